@@ -1,0 +1,57 @@
+Partial Class DiaDEWOrderEdit
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuLineGrid As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents EditToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ssTabs As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents grpOrdTot As System.Windows.Forms.GroupBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents chkExportOrder As System.Windows.Forms.CheckBox
+    Friend WithEvents lblPieceCnt As System.Windows.Forms.Label
+    Friend WithEvents lblItemCnt As System.Windows.Forms.Label
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents dgLines As System.Windows.Forms.DataGridView
+    Friend WithEvents btnSave As System.Windows.Forms.Button
+    Friend WithEvents lblMessage As System.Windows.Forms.Label
+    Friend WithEvents grpItemEntry As System.Windows.Forms.GroupBox
+    Friend WithEvents btnItemSearch As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txtQty As System.Windows.Forms.TextBox
+    Friend WithEvents txtItemNo As System.Windows.Forms.TextBox
+    Friend WithEvents lblItemDescription As System.Windows.Forms.Label
+    Friend WithEvents btnScannerClear As System.Windows.Forms.Button
+    Friend WithEvents btnScannerDump As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtCustNo As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents btnCustSearch As System.Windows.Forms.Button
+    Friend WithEvents cboCustomer As System.Windows.Forms.ComboBox
+    Friend WithEvents lblCitySt As System.Windows.Forms.Label
+    Friend WithEvents lblAddr1 As System.Windows.Forms.Label
+    Friend WithEvents grpOrdHdr As System.Windows.Forms.GroupBox
+    Friend WithEvents lblUnit As System.Windows.Forms.Label
+    Friend WithEvents cboUnit As System.Windows.Forms.ComboBox
+    Friend WithEvents txtPO As System.Windows.Forms.TextBox
+    Friend WithEvents lblPOHeader As System.Windows.Forms.Label
+    Friend WithEvents cboOrderType As System.Windows.Forms.ComboBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtMessage As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtRoute As System.Windows.Forms.TextBox
+    Friend WithEvents lblRouteHeader As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtRemoteOrderNo As System.Windows.Forms.TextBox
+    Friend WithEvents btnHelp As System.Windows.Forms.Button
+    Friend WithEvents btnExit As System.Windows.Forms.Button
+    Friend WithEvents btnDelete As System.Windows.Forms.Button
+    Friend WithEvents lblCustomer As System.Windows.Forms.Label
+    Friend WithEvents lblWarehouse As System.Windows.Forms.Label
+    Friend WithEvents cboWarehouse As System.Windows.Forms.ComboBox
+    Friend WithEvents cboItemUnit As System.Windows.Forms.ComboBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents btnPrint As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,412 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class DiaDEWOrderView
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(DiaDEWOrderView))
+        Me.ssTabs = New System.Windows.Forms.TabControl
+        Me.TabPage2 = New System.Windows.Forms.TabPage
+        Me.GroupBox4 = New System.Windows.Forms.GroupBox
+        Me.lblPieceCnt = New System.Windows.Forms.Label
+        Me.lblItemCnt = New System.Windows.Forms.Label
+        Me.Label9 = New System.Windows.Forms.Label
+        Me.Label8 = New System.Windows.Forms.Label
+        Me.GroupBox3 = New System.Windows.Forms.GroupBox
+        Me.txtPO = New System.Windows.Forms.TextBox
+        Me.lblPOHeader = New System.Windows.Forms.Label
+        Me.txtMessage = New System.Windows.Forms.TextBox
+        Me.Label5 = New System.Windows.Forms.Label
+        Me.txtOrderType = New System.Windows.Forms.TextBox
+        Me.txtRemoteOrderNo = New System.Windows.Forms.TextBox
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.txtRoute = New System.Windows.Forms.TextBox
+        Me.lblRouteHeader = New System.Windows.Forms.Label
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox
+        Me.lblSlsmn = New System.Windows.Forms.Label
+        Me.lblWhse = New System.Windows.Forms.Label
+        Me.lblCitySt = New System.Windows.Forms.Label
+        Me.lblAddr1 = New System.Windows.Forms.Label
+        Me.lblCustomer = New System.Windows.Forms.Label
+        Me.TabPage3 = New System.Windows.Forms.TabPage
+        Me.dgLines = New System.Windows.Forms.DataGridView
+        Me.btnExit = New System.Windows.Forms.Button
+        Me.lblMessage = New System.Windows.Forms.Label
+        Me.btnHelp = New System.Windows.Forms.Button
+        Me.ssTabs.SuspendLayout()
+        Me.TabPage2.SuspendLayout()
+        Me.GroupBox4.SuspendLayout()
+        Me.GroupBox3.SuspendLayout()
+        Me.GroupBox2.SuspendLayout()
+        Me.TabPage3.SuspendLayout()
+        CType(Me.dgLines, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'ssTabs
+        '
+        Me.ssTabs.Controls.Add(Me.TabPage2)
+        Me.ssTabs.Controls.Add(Me.TabPage3)
+        Me.ssTabs.Location = New System.Drawing.Point(3, 11)
+        Me.ssTabs.Name = "ssTabs"
+        Me.ssTabs.SelectedIndex = 0
+        Me.ssTabs.Size = New System.Drawing.Size(577, 321)
+        Me.ssTabs.TabIndex = 41
+        '
+        'TabPage2
+        '
+        Me.TabPage2.Controls.Add(Me.GroupBox4)
+        Me.TabPage2.Controls.Add(Me.GroupBox3)
+        Me.TabPage2.Controls.Add(Me.GroupBox2)
+        Me.TabPage2.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage2.Name = "TabPage2"
+        Me.TabPage2.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage2.Size = New System.Drawing.Size(569, 295)
+        Me.TabPage2.TabIndex = 1
+        Me.TabPage2.Text = "Order Header"
+        Me.TabPage2.UseVisualStyleBackColor = True
+        '
+        'GroupBox4
+        '
+        Me.GroupBox4.Controls.Add(Me.lblPieceCnt)
+        Me.GroupBox4.Controls.Add(Me.lblItemCnt)
+        Me.GroupBox4.Controls.Add(Me.Label9)
+        Me.GroupBox4.Controls.Add(Me.Label8)
+        Me.GroupBox4.Location = New System.Drawing.Point(3, 225)
+        Me.GroupBox4.Name = "GroupBox4"
+        Me.GroupBox4.Size = New System.Drawing.Size(559, 62)
+        Me.GroupBox4.TabIndex = 59
+        Me.GroupBox4.TabStop = False
+        Me.GroupBox4.Text = "Order Totals"
+        '
+        'lblPieceCnt
+        '
+        Me.lblPieceCnt.AutoSize = True
+        Me.lblPieceCnt.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPieceCnt.ForeColor = System.Drawing.Color.Black
+        Me.lblPieceCnt.Location = New System.Drawing.Point(288, 26)
+        Me.lblPieceCnt.Name = "lblPieceCnt"
+        Me.lblPieceCnt.Size = New System.Drawing.Size(14, 13)
+        Me.lblPieceCnt.TabIndex = 53
+        Me.lblPieceCnt.Text = "0"
+        '
+        'lblItemCnt
+        '
+        Me.lblItemCnt.AutoSize = True
+        Me.lblItemCnt.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblItemCnt.ForeColor = System.Drawing.Color.Black
+        Me.lblItemCnt.Location = New System.Drawing.Point(126, 26)
+        Me.lblItemCnt.Name = "lblItemCnt"
+        Me.lblItemCnt.Size = New System.Drawing.Size(14, 13)
+        Me.lblItemCnt.TabIndex = 52
+        Me.lblItemCnt.Text = "0"
+        '
+        'Label9
+        '
+        Me.Label9.AutoSize = True
+        Me.Label9.Location = New System.Drawing.Point(204, 26)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(68, 13)
+        Me.Label9.TabIndex = 51
+        Me.Label9.Text = "Piece Count:"
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.Location = New System.Drawing.Point(35, 26)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(64, 13)
+        Me.Label8.TabIndex = 50
+        Me.Label8.Text = "Item Count: "
+        '
+        'GroupBox3
+        '
+        Me.GroupBox3.Controls.Add(Me.txtPO)
+        Me.GroupBox3.Controls.Add(Me.lblPOHeader)
+        Me.GroupBox3.Controls.Add(Me.txtMessage)
+        Me.GroupBox3.Controls.Add(Me.Label5)
+        Me.GroupBox3.Controls.Add(Me.txtOrderType)
+        Me.GroupBox3.Controls.Add(Me.txtRemoteOrderNo)
+        Me.GroupBox3.Controls.Add(Me.Label1)
+        Me.GroupBox3.Controls.Add(Me.Label2)
+        Me.GroupBox3.Controls.Add(Me.txtRoute)
+        Me.GroupBox3.Controls.Add(Me.lblRouteHeader)
+        Me.GroupBox3.Location = New System.Drawing.Point(3, 100)
+        Me.GroupBox3.Name = "GroupBox3"
+        Me.GroupBox3.Size = New System.Drawing.Size(559, 119)
+        Me.GroupBox3.TabIndex = 58
+        Me.GroupBox3.TabStop = False
+        Me.GroupBox3.Text = "Order Header"
+        '
+        'txtPO
+        '
+        Me.txtPO.Enabled = False
+        Me.txtPO.Location = New System.Drawing.Point(401, 68)
+        Me.txtPO.Name = "txtPO"
+        Me.txtPO.Size = New System.Drawing.Size(143, 20)
+        Me.txtPO.TabIndex = 59
+        '
+        'lblPOHeader
+        '
+        Me.lblPOHeader.AutoSize = True
+        Me.lblPOHeader.Location = New System.Drawing.Point(324, 71)
+        Me.lblPOHeader.Name = "lblPOHeader"
+        Me.lblPOHeader.Size = New System.Drawing.Size(62, 13)
+        Me.lblPOHeader.TabIndex = 60
+        Me.lblPOHeader.Text = "PO Number"
+        '
+        'txtMessage
+        '
+        Me.txtMessage.Enabled = False
+        Me.txtMessage.Location = New System.Drawing.Point(129, 68)
+        Me.txtMessage.Name = "txtMessage"
+        Me.txtMessage.Size = New System.Drawing.Size(147, 20)
+        Me.txtMessage.TabIndex = 57
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(18, 71)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(94, 13)
+        Me.Label5.TabIndex = 58
+        Me.Label5.Text = "Message for Order"
+        '
+        'txtOrderType
+        '
+        Me.txtOrderType.Enabled = False
+        Me.txtOrderType.Location = New System.Drawing.Point(280, 32)
+        Me.txtOrderType.Name = "txtOrderType"
+        Me.txtOrderType.Size = New System.Drawing.Size(135, 20)
+        Me.txtOrderType.TabIndex = 56
+        '
+        'txtRemoteOrderNo
+        '
+        Me.txtRemoteOrderNo.Enabled = False
+        Me.txtRemoteOrderNo.Location = New System.Drawing.Point(131, 32)
+        Me.txtRemoteOrderNo.Name = "txtRemoteOrderNo"
+        Me.txtRemoteOrderNo.Size = New System.Drawing.Size(52, 20)
+        Me.txtRemoteOrderNo.TabIndex = 3
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(21, 35)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(104, 13)
+        Me.Label1.TabIndex = 52
+        Me.Label1.Text = "Internal Sequence #"
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(204, 35)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(60, 13)
+        Me.Label2.TabIndex = 55
+        Me.Label2.Text = "Order Type"
+        '
+        'txtRoute
+        '
+        Me.txtRoute.Enabled = False
+        Me.txtRoute.Location = New System.Drawing.Point(474, 32)
+        Me.txtRoute.Name = "txtRoute"
+        Me.txtRoute.Size = New System.Drawing.Size(70, 20)
+        Me.txtRoute.TabIndex = 5
+        '
+        'lblRouteHeader
+        '
+        Me.lblRouteHeader.AutoSize = True
+        Me.lblRouteHeader.Location = New System.Drawing.Point(421, 35)
+        Me.lblRouteHeader.Name = "lblRouteHeader"
+        Me.lblRouteHeader.Size = New System.Drawing.Size(36, 13)
+        Me.lblRouteHeader.TabIndex = 53
+        Me.lblRouteHeader.Text = "Route"
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.lblSlsmn)
+        Me.GroupBox2.Controls.Add(Me.lblWhse)
+        Me.GroupBox2.Controls.Add(Me.lblCitySt)
+        Me.GroupBox2.Controls.Add(Me.lblAddr1)
+        Me.GroupBox2.Controls.Add(Me.lblCustomer)
+        Me.GroupBox2.Location = New System.Drawing.Point(3, 6)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(559, 88)
+        Me.GroupBox2.TabIndex = 57
+        Me.GroupBox2.TabStop = False
+        Me.GroupBox2.Text = "Customer Details"
+        '
+        'lblSlsmn
+        '
+        Me.lblSlsmn.AutoSize = True
+        Me.lblSlsmn.Location = New System.Drawing.Point(353, 39)
+        Me.lblSlsmn.Name = "lblSlsmn"
+        Me.lblSlsmn.Size = New System.Drawing.Size(93, 13)
+        Me.lblSlsmn.TabIndex = 52
+        Me.lblSlsmn.Text = "Default Salesman:"
+        Me.lblSlsmn.Visible = False
+        '
+        'lblWhse
+        '
+        Me.lblWhse.AutoSize = True
+        Me.lblWhse.Location = New System.Drawing.Point(353, 26)
+        Me.lblWhse.Name = "lblWhse"
+        Me.lblWhse.Size = New System.Drawing.Size(102, 13)
+        Me.lblWhse.TabIndex = 51
+        Me.lblWhse.Text = "Default Warehouse:"
+        Me.lblWhse.Visible = False
+        '
+        'lblCitySt
+        '
+        Me.lblCitySt.AutoSize = True
+        Me.lblCitySt.Location = New System.Drawing.Point(31, 61)
+        Me.lblCitySt.Name = "lblCitySt"
+        Me.lblCitySt.Size = New System.Drawing.Size(58, 13)
+        Me.lblCitySt.TabIndex = 50
+        Me.lblCitySt.Text = "City, State:"
+        '
+        'lblAddr1
+        '
+        Me.lblAddr1.AutoSize = True
+        Me.lblAddr1.Location = New System.Drawing.Point(31, 48)
+        Me.lblAddr1.Name = "lblAddr1"
+        Me.lblAddr1.Size = New System.Drawing.Size(48, 13)
+        Me.lblAddr1.TabIndex = 49
+        Me.lblAddr1.Text = "Address:"
+        '
+        'lblCustomer
+        '
+        Me.lblCustomer.AutoSize = True
+        Me.lblCustomer.Location = New System.Drawing.Point(30, 26)
+        Me.lblCustomer.Name = "lblCustomer"
+        Me.lblCustomer.Size = New System.Drawing.Size(128, 13)
+        Me.lblCustomer.TabIndex = 48
+        Me.lblCustomer.Text = "Customer Number : Name"
+        '
+        'TabPage3
+        '
+        Me.TabPage3.Controls.Add(Me.dgLines)
+        Me.TabPage3.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage3.Name = "TabPage3"
+        Me.TabPage3.Size = New System.Drawing.Size(569, 295)
+        Me.TabPage3.TabIndex = 2
+        Me.TabPage3.Text = "Item Lines"
+        Me.TabPage3.UseVisualStyleBackColor = True
+        '
+        'dgLines
+        '
+        Me.dgLines.AllowUserToAddRows = False
+        Me.dgLines.AllowUserToDeleteRows = False
+        Me.dgLines.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgLines.Location = New System.Drawing.Point(5, 12)
+        Me.dgLines.Name = "dgLines"
+        Me.dgLines.ReadOnly = True
+        Me.dgLines.RowHeadersVisible = False
+        Me.dgLines.Size = New System.Drawing.Size(561, 280)
+        Me.dgLines.TabIndex = 10
+        '
+        'btnExit
+        '
+        Me.btnExit.Location = New System.Drawing.Point(511, 334)
+        Me.btnExit.Name = "btnExit"
+        Me.btnExit.Size = New System.Drawing.Size(50, 20)
+        Me.btnExit.TabIndex = 11
+        Me.btnExit.Text = "E&xit"
+        Me.btnExit.UseVisualStyleBackColor = True
+        '
+        'lblMessage
+        '
+        Me.lblMessage.AutoEllipsis = True
+        Me.lblMessage.ForeColor = System.Drawing.Color.Red
+        Me.lblMessage.Location = New System.Drawing.Point(4, 335)
+        Me.lblMessage.Name = "lblMessage"
+        Me.lblMessage.Size = New System.Drawing.Size(501, 19)
+        Me.lblMessage.TabIndex = 40
+        Me.lblMessage.Text = "lblMessage"
+        '
+        'btnHelp
+        '
+        Me.btnHelp.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnHelp.Location = New System.Drawing.Point(562, 334)
+        Me.btnHelp.Name = "btnHelp"
+        Me.btnHelp.Size = New System.Drawing.Size(18, 20)
+        Me.btnHelp.TabIndex = 42
+        Me.btnHelp.Text = "?"
+        '
+        'frmCALRODOROrderView
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(592, 366)
+        Me.Controls.Add(Me.btnHelp)
+        Me.Controls.Add(Me.ssTabs)
+        Me.Controls.Add(Me.lblMessage)
+        Me.Controls.Add(Me.btnExit)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmCALRODOROrderView"
+        Me.Text = "CALRODOR Express - Order View"
+        Me.ssTabs.ResumeLayout(False)
+        Me.TabPage2.ResumeLayout(False)
+        Me.GroupBox4.ResumeLayout(False)
+        Me.GroupBox4.PerformLayout()
+        Me.GroupBox3.ResumeLayout(False)
+        Me.GroupBox3.PerformLayout()
+        Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox2.PerformLayout()
+        Me.TabPage3.ResumeLayout(False)
+        CType(Me.dgLines, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents ssTabs As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents txtOrderType As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtRoute As System.Windows.Forms.TextBox
+    Friend WithEvents lblRouteHeader As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtRemoteOrderNo As System.Windows.Forms.TextBox
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents dgLines As System.Windows.Forms.DataGridView
+    Friend WithEvents btnExit As System.Windows.Forms.Button
+    Friend WithEvents lblMessage As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblSlsmn As System.Windows.Forms.Label
+    Friend WithEvents lblWhse As System.Windows.Forms.Label
+    Friend WithEvents lblCitySt As System.Windows.Forms.Label
+    Friend WithEvents lblAddr1 As System.Windows.Forms.Label
+    Friend WithEvents lblCustomer As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblPieceCnt As System.Windows.Forms.Label
+    Friend WithEvents lblItemCnt As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents txtPO As System.Windows.Forms.TextBox
+    Friend WithEvents lblPOHeader As System.Windows.Forms.Label
+    Friend WithEvents txtMessage As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents btnHelp As System.Windows.Forms.Button
+End Class
