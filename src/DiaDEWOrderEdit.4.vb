@@ -431,8 +431,8 @@ Partial Public Class DiaDEWOrderEdit
 
         Try
             Dim lngError As Long = -1
-            Dim strPath As String = "C:\CALRODOR"
-            Dim strFile As String = "DEItems.txt"
+            Dim strPath As String = IO.Path.GetDirectoryName(objSettings.strPathFileLoadText)
+            Dim strFile As String = IO.Path.GetFileName(objSettings.strPathFileLoadText)
             strMessage("", 0)
 
             mclsBarCodes = getBarcodesViaText(strPath, strFile, lngError)
@@ -477,8 +477,8 @@ Partial Public Class DiaDEWOrderEdit
 
         Try
             Dim lngError As Long = -1
-            Dim strPath As String = "C:\CALRODOR"
-            Dim strFile As String = "DEItems.csv"
+            Dim strPath As String = IO.Path.GetDirectoryName(objSettings.strPathFileLoadCSV)
+            Dim strFile As String = IO.Path.GetFileName(objSettings.strPathFileLoadCSV)
             strMessage("", 0)
 
             mclsBarCodes = getBarcodesViaCSV(strPath, strFile, lngError)

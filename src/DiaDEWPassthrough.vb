@@ -261,7 +261,7 @@ Public Class DiaDEWPassthrough
                 lngRCode = 0
             Else
                 lbxCommMessages.Items.Add("READING SCANNER INPUT")
-                mclsBarCodes = getBarcodes(mlngCommPort, lngRCode)
+                mclsBarCodes = modOpticon.getBarcodes(mlngCommPort, lngRCode)
                 lbxCommMessages.Items.Add("...DATA: " & mclsBarCodes.barCodes.Count.ToString & " UPCs.")
             End If
 
@@ -311,8 +311,8 @@ Public Class DiaDEWPassthrough
     Private Function ReceiveDataViaText() As Boolean
         Try
             Dim lngRCode As Long = -1
-            Dim strPath As String = "C:\CALRODOR"
-            Dim strFile As String = "DEItems.txt"
+            Dim strPath As String = IO.Path.GetDirectoryName(objSettings.strPathFileLoadText)
+            Dim strFile As String = IO.Path.GetFileName(objSettings.strPathFileLoadText)
 
             strMessage("")
             lbxCommMessages.Items.Clear()
@@ -369,8 +369,8 @@ Public Class DiaDEWPassthrough
     Private Function ReceiveDataViaCSV() As Boolean
         Try
             Dim lngRCode As Long = -1
-            Dim strPath As String = "C:\CALRODOR"
-            Dim strFile As String = "DEItems.csv"
+            Dim strPath As String = IO.Path.GetDirectoryName(objSettings.strPathFileLoadCSV)
+            Dim strFile As String = IO.Path.GetFileName(objSettings.strPathFileLoadCSV)
 
             strMessage("")
             lbxCommMessages.Items.Clear()

@@ -2,9 +2,6 @@ Imports System.IO
 Imports Microsoft.Win32
 
 Partial Public Class clsCALRODORExpressSettings
-    Public Property strLabelAutoBatchesPath As String
-    Public Property strLocalExportPath As String
-    Public Property strLocalSavePath As String
 
 #Region " Enumerations "
     ''' <summary>

@@ -6,9 +6,10 @@ Partial Public Class clsCALRODORExpressSettings
 	''' <summary>
 	''' Field initializers run in declaration order when the object is built, so every path below
 	''' that starts from mstrCALRODORPath takes this default. Assigning strCALRODORPath later does not move
-	''' LabelSheets, Library, Temp, FilesToImport and the rest; each has its own setter.
+	''' LabelSheets, Library, Temp, FilesToImport and the rest; each has its own setter. The root is
+	''' "C:\CALRODOR" unless the environment variable CALRODOR_PATH names another folder.
 	''' </summary>
-	Dim mstrCALRODORPath As String = "C:\CALRODOR"
+	Dim mstrCALRODORPath As String = If(Environment.GetEnvironmentVariable("CALRODOR_PATH"), "C:\CALRODOR")
 	''' <summary>
 	''' gstrInstallPath is copied once, when the object is constructed. A later change to the global
 	''' does not reach this instance or the icon and dot paths built from it.
@@ -16,7 +17,7 @@ Partial Public Class clsCALRODORExpressSettings
 	Dim mstrInstallPath As String = gstrInstallPath
     ''' <summary>
     ''' This reads the strCALRODORPath property while fields are still being initialized. It only gets
-    ''' "C:\CALRODOR" because mstrCALRODORPath is declared above it; moving this line higher would give
+    ''' the root because mstrCALRODORPath is declared above it; moving this line higher would give
     ''' Nothing.
     ''' </summary>
     Dim mstrINIPath As String = strCALRODORPath 'Actual directory containing INI.XML
@@ -31,9 +32,9 @@ Partial Public Class clsCALRODORExpressSettings
     Dim mstrAudioPath As String = mstrCALRODORPath & "\Audio"
 
     'INI values
-    Dim mstrPathFileLoadText = "C:\CALRODOR\DEItems.txt"
-    Dim mstrPathFileLoadCSV = "C:\CALRODOR\DEItems.csv"
-    Dim mstrPathFileLoadOPL9728CSV = "C:\CALRODOR\DATA.TXT"
+    Dim mstrPathFileLoadText = mstrCALRODORPath & "\DEItems.txt"
+    Dim mstrPathFileLoadCSV = mstrCALRODORPath & "\DEItems.csv"
+    Dim mstrPathFileLoadOPL9728CSV = mstrCALRODORPath & "\DATA.TXT"
     Dim mstrPathFileLoadCS3070 = "I:\Scanned Barcodes\Barcodes.txt"
 
     Dim mblnLogoIconChanged As Boolean = False
