@@ -11,11 +11,12 @@ mkdir -p "$HOME"
 echo 'pcm.!default { type null }' > "$ALSA_CONFIG_PATH"
 
 # The test FTP host: the CALRODOR folder the settings default to, with IN, OUT, DEVICES, COPY.
-export FTP_ROOT="$work/ftp" FTP_PORT=2121 FTP_USER=dacexp FTP_PASS=testpass
+export FTP_ROOT="$work/ftp" FTP_PORT=${FTP_PORT:-2121} FTP_USER=dacexp FTP_PASS=testpass
+pasv=${FTP_PASV:-60000-60100}
 host="$FTP_ROOT/QDLS/CALRODORExp"
 mkdir -p "$host/IN" "$host/OUT" "$host/DEVICES" "$host/COPY"
 ln -s DEVICES "$host/Devices"
-/usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p $FTP_PORT -w -d "$FTP_ROOT" -u $FTP_USER -P $FTP_PASS -r 60000-60100 > "$work/ftp.log" 2>&1 &
+/usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p $FTP_PORT -w -d "$FTP_ROOT" -u $FTP_USER -P $FTP_PASS -r $pasv > "$work/ftp.log" 2>&1 &
 ftp=$!
 trap 'kill $ftp 2>/dev/null' EXIT
 sleep 1
