@@ -276,8 +276,8 @@ Partial Public Class clsCALRODORExpressSettings
                 mstrMessage &= "Creating Directory: " & mstrLocalImportPath
                 System.IO.Directory.CreateDirectory(mstrLocalImportPath)
             End If
-            ' The host file is always CUSTOMER.INI, downloaded from the configured CALRODOR folder and
-            ' saved under the same name in the import path.
+            ' The host file is always CUSTOMER.INI, downloaded from the Devices folder of the configured
+            ' CALRODOR folder and saved under the same name in the import path.
             strLocalPath = mstrLocalImportPath & "\CUSTOMER.INI"
             strRemotePath = strHostCALRODORFolderDevices & "/CUSTOMER.INI"
             '
@@ -287,9 +287,9 @@ Partial Public Class clsCALRODORExpressSettings
             mstrMessage = ""
             mstrError = ""
             '
-            strFTP = "ftp://" & objSettings.strHostFTPSite & "/" & objSettings.strHostCALRODORFolder & "/"
+            strFTP = "ftp://" & objSettings.strHostFTPSite & "/" & objSettings.strHostCALRODORFolderDevices & "/"
             If Val(objSettings.mstrHostFTPPort.Trim) <> 0 Then
-                strFTP = "ftp://" & objSettings.strHostFTPSite & ":" & objSettings.mstrHostFTPPort.Trim & "/" & objSettings.strHostCALRODORFolder & "/"
+                strFTP = "ftp://" & objSettings.strHostFTPSite & ":" & objSettings.mstrHostFTPPort.Trim & "/" & objSettings.strHostCALRODORFolderDevices & "/"
             End If
             strLocal = strLocalPath
             strRemote = "CUSTOMER.INI"
@@ -328,12 +328,12 @@ Partial Public Class clsCALRODORExpressSettings
             '
             ' Create local test file
             '
-            If System.IO.File.Exists(mstrTestPathFile) Then
+            If System.IO.File.Exists(strTestPathFile) Then
                 mstrMessage &= "File already exists so do nothing. "
             Else
                 strTest = "test"        'Just put short text in the file
                 ' Four bytes are enough to show that a file reaches the host.
-                System.IO.File.WriteAllText(mstrTestPathFile, strTest)
+                System.IO.File.WriteAllText(strTestPathFile, strTest)
                 mstrMessage &= "Creating File. "
             End If
             '

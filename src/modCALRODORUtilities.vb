@@ -110,7 +110,7 @@ Module modCALRODORUtilities
         End Try
     End Function
 
-    Public Function TestCNNViaFTPv3(ByRef pstrLog As String, ByRef pstrError As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
+    Public Function TestCNNViaFTPv3(ByRef pstrError As String, ByRef pstrLog As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
         Dim mstrLog As String = "TestCNN File To CALRODOR (3-DOS)" & vbCrLf
         Try
             Dim oUpload As New clsFTPUploadV3
@@ -283,7 +283,7 @@ Module modCALRODORUtilities
     End Function
 
     Public Function UploadViaFTPv3(ByVal pstrURI As String, ByVal pstrPathFile As String, _
-                            ByVal pstrFile As String, ByRef pstrLog As String, ByRef pstrError As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
+                            ByVal pstrFile As String, ByRef pstrError As String, ByRef pstrLog As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
         Dim mstrLog As String = "Upload File To CALRODOR (3-DOS)" & vbCrLf
 
         Try
@@ -547,7 +547,7 @@ Module modCALRODORUtilities
     End Function
 
     Private Function DownloadViaFTPv3(ByVal pstrURI As String, ByVal pstrPathFile As String, ByVal pstrFile As String, _
-                ByRef pstrLog As String, ByRef pstrError As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
+                ByRef pstrError As String, ByRef pstrLog As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
         Dim mstrLog As String = "Download Method (3):Use DOS FTP" & vbCrLf
 
         Try
@@ -574,7 +574,7 @@ Module modCALRODORUtilities
     End Function
 
     Private Function DownloadViaFTPv4(ByVal pstrURI As String, ByVal pstrPathFile As String, ByVal pstrFile As String, _
-                ByRef pstrLog As String, ByRef pstrError As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
+                ByRef pstrError As String, ByRef pstrLog As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
         Dim mstrLog As String = "Download Method (4):Use FTP Control" & vbCrLf
 
         Try
@@ -605,7 +605,7 @@ Module modCALRODORUtilities
     ''' the v5 upload, the thrown text decides what pstrError holds after the catch.
     ''' </summary>
     Private Function DownloadViaFTPv5(ByVal pstrURI As String, ByVal pstrPathFile As String, ByVal pstrFile As String, _
-                    ByRef pstrLog As String, ByRef pstrError As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
+                    ByRef pstrError As String, ByRef pstrLog As String, Optional ByVal pblnDebug As Boolean = False) As Boolean
         Dim mstrLog As String = "Download Method (5):Use FTPs Control" & vbCrLf
 
         Try
