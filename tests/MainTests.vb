@@ -3,6 +3,7 @@
 ''' start-up checks.
 ''' </summary>
 Public Class MainTests
+    Inherits TransferHost
 
     ''' <summary>
     ''' Send Orders: the X orders are merged into the RCV file sent to IN, then renamed S and moved to

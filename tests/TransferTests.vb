@@ -1,8 +1,10 @@
 ''' <summary>
 ''' Transfers with the test FTP host (tests/run.sh starts it): the Host Connection tests, Initial
-''' Settings' Activate and Initialize, Mode Settings' Test, sending orders and the three downloads.
+''' Settings' Activate and Initialize and Mode Settings' Test. Sending orders and the three downloads
+''' are tested through the main window (MainTests).
 ''' </summary>
 Public Class TransferTests
+    Inherits TransferHost
 
     <Fact>
     Public Sub HostTestConnection()
@@ -14,6 +16,11 @@ Public Class TransferTests
         objSettings.intUploadMethodIndex = 0
         Run(Sub() Call New DiaDEWHost().ShowDialog(), Clicks(Of DiaDEWHost)(Sub(f) f.btnTestCnn.PerformClick()))
         Assert.Contains(Messages, Function(m) m.Contains("no longer in use"))
+        ' The Chilkat method stops at its licence check.
+        Messages.Clear()
+        objSettings.intUploadMethodIndex = 4
+        Run(Sub() Call New DiaDEWHost().ShowDialog(), Clicks(Of DiaDEWHost)(Sub(f) f.btnTestCnn.PerformClick()))
+        Assert.Contains(Messages, Function(m) m.Contains("invalid license key"))
         ' A wrong password is reported.
         Messages.Clear()
         objSettings.intUploadMethodIndex = 3
@@ -77,7 +84,8 @@ Public Class TransferTests
         Assert.Equal(1, intFailed)
         Assert.Contains("Problem activating account", Messages(0))
         Assert.Equal(1, Messages.Count)
-        Assert.Contains("Activated on", File.ReadAllText(Path.Combine(HostDir("DEVICES"), "C001234A.DAT")))
+        Dim strDAT As String = File.ReadAllText(Path.Combine(HostDir("DEVICES"), "C001234A.DAT"))
+        Assert.StartsWith("Device Code Data File" & vbCrLf & "Activated on", strDAT)
         Assert.Equal("Test Distributor", objSettings.strDistributorName)
         Assert.False(File.Exists(objSettings.strRCVINIPathFile))
     End Sub
@@ -92,14 +100,14 @@ Public Class TransferTests
         PutOnHost("DEVICES", "C001234A.DAT", "Device Code Data File" & vbCrLf)
         Run(Sub() Call New DiaDEWModeSettings().ShowDialog(), Clicks(Of DiaDEWModeSettings)(Sub(f) f.btnTest.PerformClick()))
         Assert.Contains(Messages, Function(m) m.Contains("Test file sent."))
-        Assert.Contains("Test file sent on", File.ReadAllText(Path.Combine(HostDir("DEVICES"), "C001234A.DAT")))
+        Assert.StartsWith("Device Code Data File" & vbCrLf & "Test file sent on", File.ReadAllText(Path.Combine(HostDir("DEVICES"), "C001234A.DAT")))
     End Sub
 
 End Class
 
 ''' <summary>Helpers: the program's host settings pointed at the test host, and its folders.</summary>
-Public Module TransferHost
-    Public Sub UseTestHost()
+Public MustInherit Class TransferHost
+    Protected Shared Sub UseTestHost()
         ' The program's exe folder ends with a separator; the test runner's base folder does not.
         If Not gstrInstallPath.EndsWith("/") Then gstrInstallPath &= "/"
         objSettings.strHostFTPSite = "127.0.0.1"
@@ -109,19 +117,19 @@ Public Module TransferHost
     End Sub
 
     ''' <summary>A folder of the host's CALRODOR folder (IN, OUT, DEVICES, COPY; "" for itself).</summary>
-    Public Function HostDir(ByVal pstrSub As String) As String
+    Protected Shared Function HostDir(ByVal pstrSub As String) As String
         Return Path.Combine(Environment.GetEnvironmentVariable("FTP_ROOT"), "QDLS", "CALRODORExp", pstrSub)
     End Function
 
-    Public Sub PutOnHost(ByVal pstrSub As String, ByVal pstrName As String, ByVal pstrText As String)
+    Protected Shared Sub PutOnHost(ByVal pstrSub As String, ByVal pstrName As String, ByVal pstrText As String)
         File.WriteAllText(Path.Combine(HostDir(pstrSub), pstrName), pstrText)
     End Sub
 
     ''' <summary>A step that runs pAct on the window once the window's modal loop is running, so message boxes it shows get answered.</summary>
-    Public Function Clicks(Of T As Form)(ByVal pAct As Action(Of T)) As [Step]
+    Protected Shared Function Clicks(Of T As Form)(ByVal pAct As Action(Of T)) As [Step]
         Return OnForm(Of T)(Sub(f) f.BeginInvoke(Sub()
                                                       pAct(f)
                                                       f.Close()
                                                   End Sub))
     End Function
-End Module
+End Class
