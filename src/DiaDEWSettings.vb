@@ -427,13 +427,14 @@ Public Class DiaDEWSettings
             If Me.txtCustNo.TextLength = 0 And Me.txtSRNo.TextLength = 0 Then Throw New Exception("Enter your customer or sales number before saving.")
             If Not Me.SaveUI(True) Then Throw New Exception(mstrError)
             ' Opened from the main window, the dialog just closes. Otherwise it hides while the
-            ' main window runs modally.
+            ' main window runs modally; LoadMain closes it when the main window returns, and it
+            ' shows again only if the main window could not open.
             If mblnComingFromMain Then
                 Me.Close()
             Else
                 Me.Hide()
                 LoadMain()
-                Me.Show()
+                If Not Me.IsDisposed Then Me.Show()
             End If
         Catch ex As Exception
             mstrError = ex.Message

@@ -1,0 +1,196 @@
+Imports System.Reflection
+
+''' <summary>
+''' The settings screens, each opened the way the program opens it, and what they keep in the
+''' registry between two starts (a start here: gobjSettings = Nothing, then objSettings again).
+''' </summary>
+Public Class SettingsTests
+
+    ''' <summary>A step that acts on the window once its step has returned, so the action may open modal windows.</summary>
+    Private Shared Function Later(Of T As Form)(ByVal pAct As Action(Of T)) As [Step]
+        Return OnForm(Of T)(Sub(f) f.BeginInvoke(Sub() pAct(f)))
+    End Function
+
+    ''' <summary>Types a key into a box as a user does: the box's KeyPress handlers may refuse it.</summary>
+    Private Shared Sub Keys(ByVal txt As TextBox, ByVal pstrKeys As String)
+        For Each ch As Char In pstrKeys
+            Dim e As New KeyPressEventArgs(ch)
+            GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(txt, {e})
+            If Not e.Handled Then txt.AppendText(ch)
+        Next
+    End Sub
+
+    Private Shared Sub Login(ByVal l As DiaDEWLogin, ByVal pstrUser As String, ByVal pstrPassword As String)
+        l.UsernameTextBox.Text = pstrUser
+        l.PasswordTextBox.Text = pstrPassword
+        l.OK.PerformClick()
+    End Sub
+
+    Private Shared Function Admin() As [Step]
+        Return OnForm(Of DiaDEWLogin)(Sub(l) Login(l, "Admin", "<ADMIN_PASSWORD>"))
+    End Function
+
+    Private Shared Function SuperAdmin() As [Step]
+        Return OnForm(Of DiaDEWLogin)(Sub(l) Login(l, "SAdmin", "<SUPERADMIN_PASSWORD>"))
+    End Function
+
+    ''' <summary>The main window, as the program shows it once it is set up.</summary>
+    Private Shared Function ShowMain() As FrmDEWMain
+        Dim main As New FrmDEWMain
+        main.Show()
+        Return main
+    End Function
+
+    ''' <summary>A new start of the program: the settings are read again from the registry.</summary>
+    Private Shared Sub Restart()
+        gobjSettings = Nothing
+    End Sub
+
+    <Fact>
+    Public Sub InitialSettingsSaveOpensMainAndNextStartGoesStraightThere()
+        Fresh()
+        Dim frm As New DiaDEWSettings
+        Dim blnMain As Boolean = False
+        Dim strMessage As String = ""
+        Run(Sub()
+                frm.Show()
+                ' Test, Activate and Initialize (FTP jobs) unlock the number boxes and Save.
+                frm.grpMode.Enabled = True
+                frm.OK_Button.Enabled = True
+                Keys(frm.txtCustNo, "12a")
+                strMessage = frm.lblMessage.Text
+                Assert.Equal("12", frm.txtCustNo.Text)
+                frm.txtCustNo.Text = ""
+                Keys(frm.txtCustNo, "0012345")
+                Keys(frm.txtSRNo, "AB-12345")
+                Assert.Equal("AB-123", frm.txtSRNo.Text)
+                frm.txtSRNo.Text = ""
+                frm.OK_Button.PerformClick()
+                frm.txtFTPSite.Text = "127.0.0.01"
+                frm.OK_Button.PerformClick()
+            End Sub, OnMessage("OK"), OnForm(Of FrmDEWMain)(Sub(f)
+                                                                blnMain = True
+                                                                f.Close()
+                                                            End Sub))
+        Assert.Equal("Not a valid number (a)", strMessage)
+        Assert.True(blnMain)
+        Assert.Equal({"CALRODOR Express - Message: Enter your FTP Site information before saving."}, Messages)
+        Assert.True(frm.IsDisposed)
+
+        Restart()
+        Assert.Equal("001234", objSettings.strCustNo)
+        Assert.Equal("None", objSettings.strSlsmnNo)
+        blnMain = False
+        Dim frm2 As New DiaDEWSettings
+        Run(Sub() frm2.Show(), OnForm(Of FrmDEWMain)(Sub(f)
+                                                         blnMain = True
+                                                         f.Close()
+                                                     End Sub))
+        Assert.True(blnMain)
+    End Sub
+
+    <Fact>
+    Public Sub HostConnectionEditSaveCloseAndMessages()
+        Fresh()
+        objSettings.strMessageDetail = "Upload File To CALRODOR" ' the log a transfer leaves
+        Dim main = ShowMain()
+        Dim blnLocked, blnServer, blnImport, blnIniAdd As Boolean
+        Dim strLog As String = ""
+        Dim intMessages As Integer = -1
+        Run(Sub() main.btnHost.PerformClick(),
+            Later(Of DiaDEWHost)(Sub(h)
+                                     blnLocked = Not h.grpCALRODORServer.Enabled And Not h.btnSave.Enabled
+                                     h.btnEdit.PerformClick()
+                                     blnServer = h.grpCALRODORServer.Enabled
+                                     blnImport = h.grpImport.Enabled
+                                     blnIniAdd = h.btnIniAdd.Visible
+                                     h.txtFTPSite.Text = "127.0.0.1"
+                                     h.txtFTPPort.Text = "2199"
+                                     h.txtUsername.Text = "user1"
+                                     h.txtPassword.Text = "pass1"
+                                     h.cboDownloadMethod.SelectedIndex = 3
+                                     h.cboUploadMethod.SelectedIndex = 1
+                                     h.btnSave.PerformClick()
+                                     h.btnEdit.PerformClick()
+                                     h.txtCALRODORFolder.Text = "/Cancelled"
+                                     h.btnCancel.PerformClick()
+                                     intMessages = Messages.Count
+                                     h.btnLogfile.PerformClick()
+                                     h.btnEdit.PerformClick()
+                                     h.txtCALRODORFolder.Text = "/Other"
+                                     h.Close()
+                                 End Sub),
+            Admin(),
+            OnForm(Of DiaDEWLog)(Sub(l)
+                                     strLog = l.rtbMessage.Text
+                                     l.Close()
+                                 End Sub),
+            OnMessage("OK"))
+        main.Close()
+        Assert.True(blnLocked)
+        Assert.True(blnServer)
+        Assert.False(blnImport Or blnIniAdd)
+        Assert.Equal(0, intMessages)
+        Assert.Equal("Upload File To CALRODOR", strLog)
+        Assert.Equal({"Save Changes?: Changes haven't been saved"}, Messages)
+
+        Restart()
+        Assert.Equal("127.0.0.1", objSettings.strHostFTPSite)
+        Assert.Equal("2199", objSettings.strHostFTPPort)
+        Assert.Equal("user1", objSettings.strHostUsername)
+        Assert.Equal("pass1", objSettings.strHostPassword)
+        Assert.Equal(3, objSettings.intDownloadMethodIndex)
+        Assert.Equal(1, objSettings.intUploadMethodIndex)
+        Assert.Equal("/Other", objSettings.strHostCALRODORFolder)
+    End Sub
+
+    ''' <summary>Issue 3: INI Add (super admin only) writes the device INI inside the data root.</summary>
+    <Fact>
+    Public Sub IniAddWritesTheDeviceIniInTheDataRoot()
+        Fresh()
+        objSettings.strCustNo = "001234"
+        Dim main = ShowMain()
+        Dim blnImport As Boolean
+        Run(Sub() main.btnHost.PerformClick(),
+            Later(Of DiaDEWHost)(Sub(h)
+                                     h.btnEdit.PerformClick()
+                                     blnImport = h.grpImport.Enabled
+                                     h.btnIniAdd.PerformClick()
+                                     h.btnCancel.PerformClick()
+                                     h.btnCancel.PerformClick()
+                                 End Sub),
+            SuperAdmin())
+        main.Close()
+        Assert.True(blnImport)
+        Dim strIni As String = Path.Combine(Root, "C001234A.INI")
+        Assert.True(File.Exists(strIni), "No INI in " & Root & ": " & String.Join(",", Directory.GetFiles(Root)))
+        Assert.Contains("CustNo^001234", File.ReadAllText(strIni))
+    End Sub
+
+    <Fact>
+    Public Sub WrongLoginKeepsTheScreenLocked()
+        Fresh()
+        Dim main = ShowMain()
+        Dim blnOpen As Boolean
+        Dim blnLocked As Boolean
+        Run(Sub() main.btnModeSettings.PerformClick(),
+            Later(Of DiaDEWModeSettings)(Sub(m)
+                                             m.btnEdit.PerformClick()
+                                             blnLocked = Not m.grpMode.Enabled And Not m.btnSave.Enabled And m.btnEdit.Enabled
+                                             m.btnCancel.PerformClick()
+                                         End Sub),
+            Later(Of DiaDEWLogin)(Sub(l)
+                                      Login(l, "Admin", "wrong")
+                                      Login(l, "Guest", "<ADMIN_PASSWORD>")
+                                      blnOpen = l.Visible
+                                      l.Cancel.PerformClick()
+                                  End Sub))
+        main.Close()
+        Assert.True(blnOpen)
+        Assert.True(blnLocked)
+        Assert.False(objSettings.blnAdminMode)
+        Assert.Equal(2, Messages.Count)
+        Assert.EndsWith(": Invalid Password", Messages(0))
+        Assert.EndsWith(": Invalid Username", Messages(1))
+    End Sub
+End Class
