@@ -7,7 +7,6 @@ Public Class DiaDEWAccessCode
         Try
             If Me.txtAccessCode.Text = "<ACCESS_CODE>" Then
                 Me.DialogResult = Windows.Forms.DialogResult.OK
-                Me.Close()
             Else
                 Throw New Exception("Invalid Code")
             End If

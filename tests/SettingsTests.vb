@@ -193,4 +193,130 @@ Public Class SettingsTests
         Assert.EndsWith(": Invalid Password", Messages(0))
         Assert.EndsWith(": Invalid Username", Messages(1))
     End Sub
+
+    <Fact>
+    Public Sub ModeSettingsSaveKeepsModeAndOrderTypesAndClearExisting()
+        Fresh()
+        Dim main = ShowMain()
+        Run(Sub() main.btnModeSettings.PerformClick(),
+            Later(Of DiaDEWModeSettings)(Sub(m)
+                                             m.btnEdit.PerformClick()
+                                             m.cboMode.SelectedIndex = 0
+                                             m.txtSlsmnNo.Text = "SR0042"
+                                             m.chkAllowedCR.Checked = True
+                                             m.chkAllowPrebooks.Checked = True
+                                             m.chkAllowPriceChg.Checked = True
+                                             m.chkUnit2.Checked = True
+                                             m.btnSave.PerformClick()
+                                             m.btnCancel.PerformClick()
+                                         End Sub),
+            SuperAdmin(), OnMessage("No"))
+        Assert.Equal(1, Messages.Count)
+        Assert.StartsWith("Download Customer File?", Messages(0))
+
+        Restart()
+        Assert.Equal(0, objSettings.intModeIndex)
+        Assert.Equal("SR0042", objSettings.strSlsmnNo)
+        Assert.True(objSettings.blnAllowCR And objSettings.blnAllowPrebooks And objSettings.blnAllowPriceChg And objSettings.blnAllowUnit2)
+        Assert.False(objSettings.blnAllowLabels Or objSettings.blnAllowUnit1)
+        Dim cboTypes As New ComboBox ' as the order screen fills its order types
+        LoadOrderTypesCBO(cboTypes, "")
+        Dim strTypes As String = String.Join(",", cboTypes.Items.Cast(Of String))
+        Assert.Equal("Order,Credit,Pre-book", strTypes)
+
+        ' Clear Existing is saved before Activate reaches the host.
+        objSettings.strHostFTPSite = "127.0.0.1"
+        objSettings.strHostFTPPort = Environment.GetEnvironmentVariable("FTP_PORT")
+        Dim blnShown As Boolean
+        Run(Sub() main.btnModeSettings.PerformClick(),
+            Later(Of DiaDEWModeSettings)(Sub(m)
+                                             blnShown = m.chkAllowedCR.Checked And m.txtSlsmnNo.Text = "SR0042"
+                                             m.btnEdit.PerformClick()
+                                             m.chkClearExisting.Checked = True
+                                             m.btnActivate.PerformClick()
+                                             m.Close()
+                                         End Sub),
+            SuperAdmin(), OnMessage("OK"), OnMessage("Cancel"))
+        main.Close()
+        Assert.True(blnShown)
+        Assert.StartsWith("CALRODOR Express - Error: Problem activating account.", Messages(1))
+        Restart()
+        Assert.Equal(0, objSettings.intModeIndex)
+        Assert.False(objSettings.blnAllowCR Or objSettings.blnAllowPrebooks Or objSettings.blnAllowPriceChg Or objSettings.blnAllowUnit2)
+    End Sub
+
+    <Fact>
+    Public Sub CollectionDeviceEditSaveKeepsScanTypePortAndFile()
+        Fresh()
+        Dim strFile As String = Path.Combine(Root, "Barcodes.txt")
+        Dim main = ShowMain()
+        Dim blnLocked As Boolean
+        Run(Sub() main.btnScanner.PerformClick(),
+            Later(Of DiaDEWScanner)(Sub(s)
+                                        blnLocked = Not s.grpMethod.Enabled And Not s.btnSave.Enabled
+                                        s.btnEdit.PerformClick()
+                                        s.cboScanTypes.SelectedIndex = 7
+                                        s.txtCommPort.Text = "COM3"
+                                        s.txtFilename.Text = strFile
+                                        s.btnSave.PerformClick()
+                                        s.btnCancel.PerformClick()
+                                    End Sub))
+        Restart()
+        Dim strShown As String = ""
+        Run(Sub() main.btnScanner.PerformClick(),
+            OnForm(Of DiaDEWScanner)(Sub(s)
+                                         strShown = s.cboScanTypes.Text & "|" & s.txtCommPort.Text & "|" & s.txtFilename.Text
+                                         s.Close()
+                                     End Sub))
+        main.Close()
+        Assert.True(blnLocked)
+        Assert.Equal(7, objSettings.intScanType)
+        Assert.Equal("COM3", objSettings.strColDevPort)
+        Assert.Equal(strFile, objSettings.strPathFileLoadCS3070)
+        Assert.Equal("Motorola CS3070|COM3|" & strFile, strShown)
+        Assert.Empty(Messages)
+    End Sub
+
+    ''' <summary>Issue 8: the main window opens the Initial Settings again only after the access code.</summary>
+    <Fact>
+    Public Sub InitialSettingsFromMainOnlyBehindTheAccessCode()
+        Fresh()
+        objSettings.strHostFTPSite = "127.0.0.01"
+        objSettings.strCustNo = "001234"
+        Dim main = ShowMain()
+        Run(Sub() main.btnSettings.PerformClick(),
+            Later(Of DiaDEWAccessCode)(Sub(a)
+                                           a.txtAccessCode.Focus()
+                                           a.txtAccessCode.Text = "guess"
+                                           a.btnEnter.Focus()
+                                           a.btnEnter.PerformClick()
+                                           a.Close()
+                                       End Sub))
+        Assert.DoesNotContain("Timed out", Messages)
+        Assert.Contains("CALRODOR Express: Please enter a valid access code before continuing.", Messages)
+        Messages.Clear()
+        Dim intMains As Integer = 0
+        Dim strCustNo As String = ""
+        Run(Sub() main.btnSettings.PerformClick(),
+            Later(Of DiaDEWAccessCode)(Sub(a)
+                                           a.txtAccessCode.Focus()
+                                           a.txtAccessCode.Text = "<ACCESS_CODE>"
+                                           a.btnEnter.Focus()
+                                           a.btnEnter.PerformClick()
+                                       End Sub),
+            OnForm(Of DiaDEWSettings)(Sub(s)
+                                          intMains = Application.OpenForms.OfType(Of FrmDEWMain).Count
+                                          strCustNo = s.txtCustNo.Text
+                                          s.txtCustNo.Text = "005678"
+                                          s.OK_Button.Enabled = True ' Initialize (an FTP job) unlocks Save
+                                          s.OK_Button.PerformClick()
+                                      End Sub))
+        Assert.True(main.Visible)
+        main.Close()
+        Assert.Equal(1, intMains)
+        Assert.Equal("001234", strCustNo)
+        Assert.Empty(Messages)
+        Restart()
+        Assert.Equal("005678", objSettings.strCustNo)
+    End Sub
 End Class
