@@ -81,14 +81,13 @@ Partial Public Class clsCALRODORExpressSettings
             '============
             '
             If Not LoadRegistryValue("AppName", strHomeBaseBranch, mstrAppName, mstrError) Then Throw New Exception(mstrError)
-            ' An empty AppName falls back to "CALRODOR Express", and only in that case is gstrAppName
-            ' updated too. A stored name leaves gstrAppName as it was.
+            ' An empty AppName falls back to "CALRODOR Express". gstrAppName takes the name either way.
             If strHomeBaseBranch <> "" Then
                 mstrAppName = strHomeBaseBranch
             Else
                 mstrAppName = "CALRODOR Express"
-                gstrAppName = mstrAppName
             End If
+            gstrAppName = mstrAppName
             '
             If Not LoadRegistryValue("LocalImportPath", strHomeBaseBranch, mstrLocalImportPath, mstrError) Then Throw New Exception(mstrError)
             If strHomeBaseBranch <> "" Then mstrLocalImportPath = strHomeBaseBranch

@@ -44,6 +44,7 @@ Public Class SettingsTests
     ''' <summary>A new start of the program: the settings are read again from the registry.</summary>
     Private Shared Sub Restart()
         gobjSettings = Nothing
+        gstrAppName = ""
     End Sub
 
     <Fact>
@@ -80,13 +81,13 @@ Public Class SettingsTests
         Restart()
         Assert.Equal("001234", objSettings.strCustNo)
         Assert.Equal("None", objSettings.strSlsmnNo)
-        blnMain = False
         Dim frm2 As New DiaDEWSettings
+        Dim strTitle As String = ""
         Run(Sub() frm2.Show(), OnForm(Of FrmDEWMain)(Sub(f)
-                                                         blnMain = True
+                                                         strTitle = f.Text
                                                          f.Close()
                                                      End Sub))
-        Assert.True(blnMain)
+        Assert.Equal("CALRODOR Express", strTitle)
     End Sub
 
     <Fact>
