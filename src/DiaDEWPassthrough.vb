@@ -283,7 +283,7 @@ Public Class DiaDEWPassthrough
 
                 Dim intPieces As Integer = 0
                 Dim intCnt As Integer
-                For intCnt = 1 To mobjSelItems.intCount
+                For intCnt = 0 To mobjSelItems.intCount - 1
                     If mobjSelItems.Item(intCnt).strItemDesc = strNull Then
                         mobjSelItems.Item(intCnt).strItemDesc = "Item Not In File"
                     End If
@@ -332,7 +332,7 @@ Public Class DiaDEWPassthrough
 
                     Dim intPieces As Integer = 0
                     Dim intCnt As Integer
-                    For intCnt = 1 To mobjSelItems.intCount
+                    For intCnt = 0 To mobjSelItems.intCount - 1
                         If mobjSelItems.Item(intCnt).strItemDesc = strNull Then
                             mobjSelItems.Item(intCnt).strItemDesc = "Item Not In File"
                         End If
@@ -390,7 +390,7 @@ Public Class DiaDEWPassthrough
 
                     Dim intPieces As Integer = 0
                     Dim intCnt As Integer
-                    For intCnt = 1 To mobjSelItems.intCount
+                    For intCnt = 0 To mobjSelItems.intCount - 1
                         If mobjSelItems.Item(intCnt).strItemDesc = strNull Then
                             mobjSelItems.Item(intCnt).strItemDesc = "Item Not In File"
                         End If
@@ -514,7 +514,7 @@ Public Class DiaDEWPassthrough
                 Dim blnSetQty As Boolean = False
                 If FindItemInSelItems(strItem, "0", objNewItem) = True Then
                     blnItemSet = True
-                    For intIndex As Integer = 1 To mobjSelItems.intCount
+                    For intIndex As Integer = 0 To mobjSelItems.intCount - 1
                         ' Lines match on item number and unit. An existing line with unit "0"
                         ' accepts a scan of any unit.
                         If mobjSelItems.Item(intIndex).strItemNum = objNewItem.strItemNum Then
@@ -523,28 +523,28 @@ Public Class DiaDEWPassthrough
                                     ' strQty is a String. With Option Strict Off, + with an
                                     ' Integer operand converts it to a number, so "3" + 2 stores
                                     ' "5". Non-numeric text throws and ends the run with False.
-                                    mobjSelItems.Item(intIndex).strQty = mobjSelItems.Item(intIndex).strQty + intQty
+                                    mobjSelItems.ReplaceQty(objNewItem.strItemNum, mobjSelItems.Item(intIndex).strUnit, mobjSelItems.Item(intIndex).strQty + intQty)
                                     Exit For
                                 Else
                                     If Val(mobjSelItems.Item(intIndex).strQty) > 0 Then
                                         ' The item scan has already counted one piece, so a
                                         ' following quantity adds one less. A line at 1 followed
                                         ' by Q5 ends at 5, not 6.
-                                        mobjSelItems.Item(intIndex).strQty = mobjSelItems.Item(intIndex).strQty + (intQty - 1)
+                                        mobjSelItems.ReplaceQty(objNewItem.strItemNum, mobjSelItems.Item(intIndex).strUnit, mobjSelItems.Item(intIndex).strQty + (intQty - 1))
                                     Else
-                                        mobjSelItems.Item(intIndex).strQty = intQty
+                                        mobjSelItems.ReplaceQty(objNewItem.strItemNum, mobjSelItems.Item(intIndex).strUnit, intQty)
                                     End If
                                     Exit For
                                 End If
                             ElseIf mobjSelItems.Item(intIndex).strUnit = "0" Then
                                 If Not blnHaveQuantity Then
-                                    mobjSelItems.Item(intIndex).strQty = mobjSelItems.Item(intIndex).strQty + intQty
+                                    mobjSelItems.ReplaceQty(objNewItem.strItemNum, mobjSelItems.Item(intIndex).strUnit, mobjSelItems.Item(intIndex).strQty + intQty)
                                     Exit For
                                 Else
                                     If Val(mobjSelItems.Item(intIndex).strQty) > 0 Then
-                                        mobjSelItems.Item(intIndex).strQty = mobjSelItems.Item(intIndex).strQty + (intQty - 1)
+                                        mobjSelItems.ReplaceQty(objNewItem.strItemNum, mobjSelItems.Item(intIndex).strUnit, mobjSelItems.Item(intIndex).strQty + (intQty - 1))
                                     Else
-                                        mobjSelItems.Item(intIndex).strQty = intQty
+                                        mobjSelItems.ReplaceQty(objNewItem.strItemNum, mobjSelItems.Item(intIndex).strUnit, intQty)
                                     End If
                                     Exit For
                                 End If
@@ -563,7 +563,7 @@ Public Class DiaDEWPassthrough
             ' Blank descriptions and units get defaults, so every saved line has text and a unit.
             ' The piece count is the sum of Val(strQty): quantities "3" and "2" give 5, and
             ' non-numeric text counts as 0.
-            For intCnt = 1 To mobjSelItems.intCount
+            For intCnt = 0 To mobjSelItems.intCount - 1
                 If mobjSelItems.Item(intCnt).strItemDesc = strNull Then
                     mobjSelItems.Item(intCnt).strItemDesc = "Item Not In File"
                 End If
@@ -653,10 +653,17 @@ Public Class DiaDEWPassthrough
         End Try
     End Function
 
+    ''' <summary>
+    ''' True when the order already has a line for the barcode as item number and unit; pobjItem is
+    ''' then that line.
+    ''' </summary>
     Private Function FindBarcodeInSelItems(ByVal pstrBarcode As String, ByVal pstrUnit As String, ByRef pobjItem As clsDESelItem) As Boolean
         Try
             Dim objItemUnit As New clsDESelItem
-            Return False
+            objItemUnit = mobjSelItems.FindItemUnit(pstrBarcode, pstrUnit)
+            If objItemUnit.blnNewItem Then Return False
+            pobjItem = objItemUnit
+            Return True
 
         Catch ex As Exception
             mstrError = ex.Message
@@ -664,10 +671,23 @@ Public Class DiaDEWPassthrough
         End Try
     End Function
 
+    ''' <summary>
+    ''' Finds the order line for the item and unit; pobjItem is then that line. An item not yet on
+    ''' the order is added once as pobjItem with no pieces, in the warehouse the lines are keyed on,
+    ''' and the caller's count of the scan gives its quantity. False only on an error.
+    ''' </summary>
     Private Function FindItemInSelItems(ByVal pstrBarcode As String, ByVal pstrUnit As String, ByRef pobjItem As clsDESelItem) As Boolean
         Try
             Dim objItemUnit As New clsDESelItem
-            Return False
+            objItemUnit = mobjSelItems.FindItemUnit(pstrBarcode, pstrUnit)
+            If objItemUnit.blnNewItem Then
+                pobjItem.strWarehouseCode = objItemUnit.strWarehouseCode
+                pobjItem.strQty = "0"
+                mobjSelItems.Add(pobjItem)
+            Else
+                pobjItem = objItemUnit
+            End If
+            Return True
 
         Catch ex As Exception
             mstrError = ex.Message

@@ -487,7 +487,7 @@ Partial Public Class clsCALRODORExpressSettings
                     mstrColDevPort = lstrValue
                 Case "ScanType"
                     If Not SetRegistryValueWithEncryption("ScanType", lstrValue, mstrError) Then Throw New Exception(mstrError)
-                    mstrColDevPort = lstrValue
+                    mintScanType = lstrValue
                 Case Else
                     mstrMessage += "Command not valid : " & pstrCmdLine & vbCrLf
             End Select

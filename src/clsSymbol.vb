@@ -167,7 +167,7 @@ Public Class clsSymbol
                 If (nPktLen > STATUS_OK) Then
 
                     csp2GetCodeType(PktData(1), mstrTemp, Len(mstrTemp))
-                    pstrMessage = mstrTemp & vbCrLf
+                    pstrMessage += mstrTemp & vbCrLf
 
                     mstrCode = " "
                     For j = 2 To nPktLen - 5

@@ -1,0 +1,49 @@
+''' <summary>
+''' Pass-through (Customer Mode): scans from a text scan file become an X order that is saved and,
+''' with Send checked, sent to the host's IN folder.
+''' </summary>
+Public Class PassthroughTests
+
+    <Fact>
+    Public Sub PassthroughSavesAndSendsScannedOrder()
+        Fresh()
+        ScanTests.WriteItems("100001Soap", "100002Towels")
+        objSettings.strHostFTPPort = Environment.GetEnvironmentVariable("FTP_PORT")
+        objSettings.strHostUsername = Environment.GetEnvironmentVariable("FTP_USER")
+        objSettings.strHostPassword = Environment.GetEnvironmentVariable("FTP_PASS")
+        objSettings.strCustNo = "001234"
+        objSettings.intLastOrderNumber = 41
+        objSettings.intScanType = 1
+        objSettings.SaveCollectionDeviceSettings()
+        ' The host holds the device file of an activated customer.
+        Dim strHost As String = Path.Combine(Environment.GetEnvironmentVariable("FTP_ROOT"), "QDLS", "CALRODORExp")
+        File.WriteAllText(Path.Combine(strHost, "DEVICES", objSettings.strRCVDataFilename), "")
+        ' Each line is an item scan and its quantity scan; 012345678905 is in no item file.
+        File.WriteAllText(objSettings.strPathFileLoadText, "100001" & vbTab & "1" & vbLf & "012345678905" & vbTab & "2" & vbLf &
+                          "100002 2" & vbLf & "100001" & vbTab & "3" & vbLf & "012345678905 1" & vbLf)
+        Dim strCounts As String = ""
+        ScanTests.FromMain(Function(m) m.btnPassthrough,
+                           OnForm(Of DiaDEWPassthrough)(Sub(f)
+                                                            f.btnGetLines.PerformClick()
+                                                            strCounts = f.lblItemCnt.Text & " " & f.lblPieceCnt.Text & " " & f.lblSeqNo.Text
+                                                            ' The scan file was cleared, so another retrieval finds nothing.
+                                                            f.BeginInvoke(Sub()
+                                                                              f.btnGetLines.PerformClick()
+                                                                              f.Close()
+                                                                          End Sub)
+                                                        End Sub))
+        Assert.Equal("3 9 42", strCounts)
+        Assert.False(File.Exists(objSettings.strPathFileLoadText))
+        Assert.Contains(Messages, Function(m) m.StartsWith("File NOT Found"))
+        Dim strSaved As String = File.ReadAllText(Path.Combine(objSettings.strLocalSavePath, "S001234000042O00300009.ORD"))
+        Dim strSent As String = File.ReadAllText(Directory.GetFiles(Path.Combine(strHost, "IN")).Single)
+        For Each strOrder As String In {strSaved, strSent}
+            Dim arrLines() As String = strOrder.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(s) s.StartsWith("I")).ToArray
+            Assert.Equal(3, arrLines.Length)
+            Assert.StartsWith("I100001       004+", arrLines(0))
+            Assert.Matches("^I0?12345678905 *003\+", arrLines(1))
+            Assert.StartsWith("I100002       002+", arrLines(2))
+        Next
+        Assert.Empty(Directory.GetFiles(objSettings.strLocalExportPath, "*.ORD"))
+    End Sub
+End Class
