@@ -400,7 +400,7 @@ Public Class DiaDEWScanner
                 EndPos = strMssg.IndexOf("!")
                 If StartPos >= 0 And EndPos >= 0 Then
                     lbxCommMessages.Items.Add("")
-                    lbxCommMessages.Items.Add(strMssg.Substring(StartPos, EndPos))
+                    lbxCommMessages.Items.Add(strMssg.Substring(StartPos, EndPos - StartPos + 1))
                 Else
                     lbxCommMessages.Items.Add(strMssg)
                 End If

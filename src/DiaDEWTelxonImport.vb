@@ -162,11 +162,9 @@ Public Class DiaDEWTelxonImport
 
                     'this is the start of an order, so isolate the order
                     lbxCommMessages.Items.Add("")
-                    ' The second argument is a length, not an end position. For
-                    ' "#S12C1234I472Q5&!" with # at 0 and ! at 16, this takes 16 characters, which
-                    ' drops the trailing !.
-                    lbxCommMessages.Items.Add(pstrLine.Substring(intIndexOrder, intIndexOrderEnd))
-                    ProcessOrders(pstrLine.Substring(intIndexOrder, intIndexOrderEnd))
+                    ' The order runs from # through !.
+                    lbxCommMessages.Items.Add(pstrLine.Substring(intIndexOrder, intIndexOrderEnd - intIndexOrder + 1))
+                    ProcessOrders(pstrLine.Substring(intIndexOrder, intIndexOrderEnd - intIndexOrder + 1))
                 Else
                     'Place line in order
                     lbxCommMessages.Items.Add(pstrLine)
@@ -473,6 +471,9 @@ Public Class DiaDEWTelxonImport
             Else
                 'write the order
                 System.IO.File.WriteAllText(pstrPathAndName, pstrText)
+                ' The number just used is recorded so the next order gets the next one.
+                objSettings.intLastOrderNumber += 1
+                objSettings.SaveDACordSettings()
                 mstrError = "Order was saved but not sent."
             End If
 

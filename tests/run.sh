@@ -21,8 +21,12 @@ ftp=$!
 trap 'kill $ftp 2>/dev/null' EXIT
 sleep 1
 
+# Serial ports: tests link a pseudo-terminal as ./COMn; fake-com's shim lets Mono open it.
+shim="$work/libptyshim.so"
+gcc -shared -fPIC -o "$shim" ../shared/serial/ptyshim.c -ldl || exit 1
+
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe 2>/dev/null || ls /root/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-timeout 3000 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/bin/Debug/net48/RENNOFEN.Tests.dll -noshadow "$@" 2>&1 | tee "$work/xunit.log"
+timeout 3000 xvfb-run -a -s "-screen 0 1280x1024x24" env LD_PRELOAD="$shim" mono "$runner" tests/bin/Debug/net48/RENNOFEN.Tests.dll -noshadow "$@" 2>&1 | tee "$work/xunit.log"
 summary=$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' "$work/xunit.log" | tail -1)
 total=$(echo "$summary" | sed -E 's/Total: ([0-9]+).*/\1/')
 errors=$(echo "$summary" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
