@@ -24,5 +24,7 @@ Public Class StartTests
                                                          f.Close()
                                                      End Sub))
         Assert.True(blnMain)
+        ' The start form closes with the main window, which ends the program.
+        Assert.True(frm.IsDisposed)
     End Sub
 End Class
