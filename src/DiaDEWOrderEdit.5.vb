@@ -448,7 +448,7 @@ Partial Public Class DiaDEWOrderEdit
             'save order header
             mobjOrder.mstrCustNumber = txtCustNo.Text
             mobjOrder.mstrOrderNumber = txtRemoteOrderNo.Text
-            mobjOrder.mstrOrderType = cboOrderType.Text
+            mobjOrder.mstrOrderType = cboOrderType.Text.Substring(0, 1)
             mobjOrder.mstrRoute = txtRoute.Text
             mobjOrder.mstrPONumber = txtPO.Text
             mobjOrder.mstrMessage = txtMessage.Text
@@ -508,7 +508,7 @@ Partial Public Class DiaDEWOrderEdit
             'save order header
             mobjOrder.mstrCustNumber = txtCustNo.Text
             mobjOrder.mstrOrderNumber = txtRemoteOrderNo.Text
-            mobjOrder.mstrOrderType = cboOrderType.Text
+            mobjOrder.mstrOrderType = cboOrderType.Text.Substring(0, 1)
             mobjOrder.mstrRoute = txtRoute.Text
             mobjOrder.mstrPONumber = txtPO.Text
             mobjOrder.mstrMessage = txtMessage.Text

@@ -52,11 +52,12 @@ Public Class clsDEItem
     End Function
 
     ''' <summary>
-    ''' An item number that is not in the items file, in the default warehouse.
+    ''' An item number that is not in the items file, in the default warehouse. The number is
+    ''' zero-filled to the item column width, the form in which order lines are looked up.
     ''' </summary>
     Public Function FillNew(ByVal pstrItemNum As String) As Boolean
         strWarehouseCode = objSettings.strDefaultWarehouse
-        strItemNum = pstrItemNum
+        strItemNum = pstrItemNum.PadLeft(Val(strIDTColumnLength(enumIDTColumns.inteColItem)), "0"c)
         strItemDesc = "New Item Not in Item File"
         strItemStatus = ""
         strStdSell = ""

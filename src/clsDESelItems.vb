@@ -202,11 +202,10 @@ Public Class clsDESelItems
                     lrowItem.Delete()
                     '// end of Change
                 End If
-                ' No AcceptChanges follows, so a row that was already committed stays in Rows
-                ' marked Deleted and still counts in Rows.Count until a later AcceptChanges.
                 lrowItem.Delete()
             Catch e As Exception
             End Try
+            mdtItems.AcceptChanges()
             RemoveItemUnit = True
         Catch e As Exception
             RemoveItemUnit = False
