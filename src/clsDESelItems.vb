@@ -574,7 +574,7 @@ Public Class clsDESelItems
                 Dim lobjitem As clsDEItem = objSettings.objItems.FindViaCALRODORLogic(larrItemNum, "None")
                 ' A non-blank filler means the combined number is looked up and replaced by the
                 ' item file's number when found; otherwise the bare item number is looked up in
-                ' the default warehouse.
+                ' the default warehouse and kept as the line's item number.
                 If pobj.Item(lintLine).mstrFiller.Trim.Length > 0 Then
                     lobjitem = objSettings.objItems.FindViaCALRODORLogic(larrItemNum, "None")
                     If lobjitem.strItemNum = strNull Then
@@ -583,6 +583,7 @@ Public Class clsDESelItems
                         lrowItem.Item(enumDTColumns.inteColItem) = lobjitem.strItemNum
                     End If
                 Else
+                    lrowItem.Item(enumDTColumns.inteColItem) = pobj.Item(lintLine).mstrItemNo
                     lobjitem = objSettings.objItems.FindWhseItem(objSettings.strDefaultWarehouse, pobj.Item(lintLine).mstrItemNo)
                 End If
                 If lobjitem.strItemDesc = strNull Then

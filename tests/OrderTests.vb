@@ -76,10 +76,13 @@ Public Class OrderTests
 
     ''' <summary>The first error of a step; the step's window is then closed so the test ends.</summary>
     Public Shared Failure As Exception
+    ''' <summary>The windows the steps acted on, disposed after the run (Mono's finalizer of an undisposed dialog fails).</summary>
+    Public Shared Acted As New List(Of Form)
 
     ''' <summary>OnForm whose errors are kept in Failure (an error inside a timer tick would hang the run).</summary>
     Public Shared Function OnSafe(Of T As Form)(ByVal pAct As Action(Of T)) As [Step]
         Return OnForm(Of T)(Sub(f)
+                                Acted.Add(f)
                                 Try
                                     pAct(f)
                                 Catch ex As Exception
@@ -93,6 +96,10 @@ Public Class OrderTests
     Public Shared Sub RunSafe(ByVal pAction As Action, ParamArray pSteps() As [Step])
         Failure = Nothing
         Run(pAction, pSteps)
+        For Each f In Acted
+            f.Dispose()
+        Next
+        Acted.Clear()
         If Failure IsNot Nothing Then Throw New Exception("Step failed", Failure)
     End Sub
 
@@ -112,7 +119,9 @@ Public Class OrderTests
     End Function
 
     Public Shared Function OrderFiles() As String()
-        Return Directory.GetFiles(Path.Combine(Root, "OrdersToExport"), "*.ORD").Select(Function(s) Path.GetFileName(s)).ToArray
+        Dim strDir = Path.Combine(Root, "OrdersToExport")
+        If Not Directory.Exists(strDir) Then Return {}
+        Return Directory.GetFiles(strDir, "*.ORD").Select(Function(s) Path.GetFileName(s)).ToArray
     End Function
 
     Public Shared Function OrderText(ByVal pstrFile As String) As String
@@ -232,5 +241,211 @@ Public Class OrderTests
         Assert.True(File.Exists(strCue), "no cue played")
         Assert.Equal(2, intRows)
         Assert.Equal("X001234000000O00200006.ORD", Assert.Single(OrderFiles()))
+    End Sub
+
+    <Fact>
+    Public Sub OrderTypeLetterKeepsInactiveCheckAfterDraftSave()
+        Setup()
+        NewOrder(Sub(f)
+                     ' The first line saves a draft, which stores the order type.
+                     KeyItem(f, "123", "1")
+                     ' OLD THING has status D: refused on an order.
+                     Run(Sub()
+                             f.txtItemNo.Focus()
+                             f.txtItemNo.Text = "789"
+                             Key(f.txtItemNo, Keys.Enter)
+                         End Sub, OnMessage("OK"))
+                     KeyItem(f, "456", "2")
+                     f.btnSave.PerformClick()
+                 End Sub).Close()
+        Assert.Contains(Messages, Function(m) m.Contains("This item is inactive"))
+        Dim strFile = Assert.Single(OrderFiles())
+        Assert.Equal("X001234000000O00200003.ORD", strFile)
+        Assert.DoesNotContain("I000789", OrderText(strFile))
+    End Sub
+
+    <Fact>
+    Public Sub DeletedLineLeavesFileAndCounts()
+        Setup()
+        Dim strCounts As String = ""
+        NewOrder(Sub(f)
+                     KeyItem(f, "123", "4")
+                     KeyItem(f, "456", "2")
+                     Run(Sub() LineMenu(f, "000123", f.EditToolStripMenuItem), OnSafe(Of DiaDEWOrderLine)(
+                         Sub(l)
+                             l.txtQty.Text = "5"
+                             l.btnSave.PerformClick()
+                         End Sub))
+                     LineMenu(f, "000456", f.DeleteToolStripMenuItem)
+                     strCounts = f.lblItemCnt.Text & "/" & f.lblPieceCnt.Text
+                     f.btnSave.PerformClick()
+                 End Sub).Close()
+        Assert.Equal("1/5", strCounts)
+        Dim strFile = Assert.Single(OrderFiles())
+        Assert.Equal("X001234000000O00100005.ORD", strFile)
+        Assert.Equal({"I000123       005+ 0000000  "}, OrderText(strFile).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith("I")))
+    End Sub
+
+    <Fact>
+    Public Sub CustomerChoiceFollowsMode()
+        Setup()
+        ' Sales rep 000042: his customers, the order closed until one is picked.
+        objSettings.intModeIndex = 0
+        objSettings.strSlsmnNo = "000042"
+        Dim lstRep As New List(Of String), blnClosed As Boolean, strAddr As String = ""
+        NewOrder(Sub(f)
+                     lstRep.AddRange(f.cboCustomer.Items.Cast(Of String).Select(Function(s) s.Split(":"c)(1)))
+                     blnClosed = Not f.grpItemEntry.Enabled
+                     f.cboCustomer.SelectedIndex = lstRep.IndexOf("005555")
+                     strAddr = f.lblAddr1.Text.Trim & ", " & f.lblCitySt.Text.Trim
+                     KeyItem(f, "123", "1")
+                     f.btnSave.PerformClick()
+                 End Sub).Close()
+        Assert.Equal({"001234", "005555"}, lstRep.OrderBy(Function(s) s))
+        Assert.True(blnClosed)
+        Assert.Equal("1 MAIN ST, AKRON                         , OH", strAddr)
+        Dim strFile = Assert.Single(OrderFiles())
+        Assert.StartsWith("X005555", strFile)
+        Assert.StartsWith("H00004200005555", OrderText(strFile).Split({vbCrLf}, StringSplitOptions.None)(1))
+        File.Delete(Path.Combine(Root, "OrdersToExport", strFile))
+        ' Corporate mode: the customers of the corporate list.
+        objSettings.intModeIndex = 2
+        objSettings.strCorpCustNos = "001234,007777"
+        Dim lstCorp As New List(Of String)
+        NewOrder(Sub(f)
+                     lstCorp.AddRange(f.cboCustomer.Items.Cast(Of String).Select(Function(s) s.Split(":"c)(1)))
+                     f.cboCustomer.SelectedIndex = lstCorp.IndexOf("007777")
+                     KeyItem(f, "123", "1")
+                     f.btnSave.PerformClick()
+                 End Sub).Close()
+        Assert.Equal({"001234", "007777"}, lstCorp.OrderBy(Function(s) s))
+        Assert.StartsWith("X007777", Assert.Single(OrderFiles()))
+    End Sub
+
+    <Fact>
+    Public Sub CustomerSearchPicksCustomer()
+        Setup()
+        objSettings.intModeIndex = 0
+        objSettings.strSlsmnNo = "000042"
+        Dim intFound As Integer, strCust As String = ""
+        NewOrder(Sub(f)
+                     Run(Sub() f.btnCustSearch.PerformClick(), OnSafe(Of DiaDEWCustSearch)(
+                         Sub(s)
+                             s.txtCustName.Text = "beta"
+                             s.btnFind.PerformClick()
+                             intFound = s.dgCustomers.RowCount
+                             Mouse(s.dgCustomers, "OnMouseDoubleClick", MouseButtons.Left, s.dgCustomers.GetCellDisplayRectangle(DiaDEWCustSearch.enumGridColumns.inteCustNo, 0, False))
+                         End Sub))
+                     strCust = f.txtCustNo.Text & " " & f.cboCustomer.Text.Split(":"c)(0).Trim
+                     KeyItem(f, "123", "1")
+                     f.btnSave.PerformClick()
+                 End Sub).Close()
+        Assert.Equal(1, intFound)
+        Assert.Equal("005555 BETA MART", strCust)
+        Assert.StartsWith("X005555", Assert.Single(OrderFiles()))
+    End Sub
+
+    <Fact>
+    Public Sub HeaderRulesFollowOrderType()
+        Setup()
+        objSettings.blnAllowCR = True
+        objSettings.blnAllowPrebooks = True
+        objSettings.blnAllowRoutes = True
+        objSettings.blnAllowPOs = True
+        ' Credit: a reason of at most 4 characters, written after CR; lines carry "-".
+        NewOrder(Sub(f)
+                     f.cboOrderType.SelectedItem = "Credit"
+                     Type(f.txtRoute, "R12345")
+                     Type(f.txtPO, "PO-0123456789012345678901")
+                     Type(f.txtMessage, "DAMAGED IN TRANSIT, RETURNED")
+                     KeyItem(f, "123", "2")
+                     f.btnSave.PerformClick()
+                 End Sub).Close()
+        Dim strFile = Assert.Single(OrderFiles())
+        Assert.Equal("X001234000000C00100002.ORD", strFile)
+        Dim lines = OrderText(strFile).Split({vbCrLf}, StringSplitOptions.None)
+        Assert.Equal("H      00001234  DAMAGED IN TRANSIT, RE       CRR123PO-0123456789012345678D", lines(1))
+        Assert.Equal("I000123       002- 0000000  ", lines(2))
+        File.Delete(Path.Combine(Root, "OrdersToExport", strFile))
+        ' Pre-book: a six-character ship date and a message of 12 go into the message field.
+        NewOrder(Sub(f)
+                     f.cboOrderType.SelectedItem = "Pre-book"
+                     Type(f.txtRoute, "1231240")
+                     Type(f.txtMessage, "DELIVER TO BACK DOOR")
+                     KeyItem(f, "123", "3")
+                     f.btnSave.PerformClick()
+                 End Sub).Close()
+        strFile = Assert.Single(OrderFiles())
+        Assert.Equal("X001234000001P00100003.ORD", strFile)
+        Assert.StartsWith("H      00001234  SHIP 123124DELIVER TO B      PREBOK", OrderText(strFile).Split({vbCrLf}, StringSplitOptions.None)(1))
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsHoldWhenNotReadyForExport()
+        Setup()
+        NewOrder(Sub(f)
+                     KeyItem(f, "123", "2")
+                     f.ssTabs.SelectedIndex = 0
+                     f.chkExportOrder.Checked = False
+                     f.btnSave.PerformClick()
+                     f.btnSave.PerformClick()
+                 End Sub).Close()
+        Assert.Equal({"H001234000000O00100002.ORD"}, OrderFiles())
+    End Sub
+
+    <Fact>
+    Public Sub ExitAsksBeforeDiscardingOrder()
+        Setup()
+        Dim blnOpen As Boolean
+        NewOrder(Sub(f)
+                     Run(Sub() f.btnExit.PerformClick(), OnMessage("Cancel"))
+                     blnOpen = f.Visible
+                     Run(Sub() f.btnExit.PerformClick(), OnMessage("OK"))
+                 End Sub).Close()
+        Assert.True(blnOpen)
+        Assert.Equal(2, Messages.Count)
+        Assert.Contains("exit without saving", Messages(0))
+        Assert.Empty(OrderFiles())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteOrderRemovesItsFile()
+        Setup()
+        Dim intDrafts As Integer
+        NewOrder(Sub(f)
+                     KeyItem(f, "123", "2")
+                     intDrafts = OrderFiles().Length
+                     Run(Sub() f.btnDelete.PerformClick(), OnMessage("OK"))
+                 End Sub).Close()
+        Assert.Equal(1, intDrafts)
+        Assert.Empty(OrderFiles())
+    End Sub
+
+    <Fact>
+    Public Sub EditOrderFromMainListLoadsAndResaves()
+        Setup()
+        Dim frm = NewOrder(Sub(f)
+                               KeyItem(f, "123", "4")
+                               f.btnSave.PerformClick()
+                           End Sub)
+        Dim lines As New List(Of String), strTitle As String = ""
+        frm.lstOrders.SelectedIndex = 0
+        RunSafe(Sub() frm.btnEditOrder.PerformClick(), OnSafe(Of DiaDEWOrderEdit)(
+                Sub(f)
+                    strTitle = f.Text
+                    lines.AddRange(GridLines(f))
+                    ' The same item again adds to its loaded line.
+                    Run(Sub() KeyItem(f, "123", "1"), OnMessage("Yes"))
+                    KeyItem(f, "456", "1")
+                    f.btnSave.PerformClick()
+                End Sub))
+        Assert.EndsWith("Order Edit", strTitle)
+        Assert.Equal({"000123 BLUE WIDGET 4"}, lines)
+        Dim strFile = Assert.Single(OrderFiles())
+        Assert.Equal("X001234000000O00200006.ORD", strFile)
+        Assert.Contains("I000123       005+", OrderText(strFile))
+        Assert.Contains("I000456       001+", OrderText(strFile))
+        Assert.Equal({strFile}, frm.lstOrders.Items.Cast(Of String))
+        frm.Close()
     End Sub
 End Class
