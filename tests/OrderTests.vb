@@ -87,7 +87,7 @@ Public Class OrderTests
                                     pAct(f)
                                 Catch ex As Exception
                                     If Failure Is Nothing Then Failure = ex
-                                    f.Close()
+                                    f.BeginInvoke(New Action(AddressOf f.Close))
                                 End Try
                             End Sub)
     End Function
