@@ -202,11 +202,10 @@ Public Class clsDESelItems
                     lrowItem.Delete()
                     '// end of Change
                 End If
-                ' No AcceptChanges follows, so a row that was already committed stays in Rows
-                ' marked Deleted and still counts in Rows.Count until a later AcceptChanges.
                 lrowItem.Delete()
             Catch e As Exception
             End Try
+            mdtItems.AcceptChanges()
             RemoveItemUnit = True
         Catch e As Exception
             RemoveItemUnit = False
@@ -575,7 +574,7 @@ Public Class clsDESelItems
                 Dim lobjitem As clsDEItem = objSettings.objItems.FindViaCALRODORLogic(larrItemNum, "None")
                 ' A non-blank filler means the combined number is looked up and replaced by the
                 ' item file's number when found; otherwise the bare item number is looked up in
-                ' the default warehouse.
+                ' the default warehouse and kept as the line's item number.
                 If pobj.Item(lintLine).mstrFiller.Trim.Length > 0 Then
                     lobjitem = objSettings.objItems.FindViaCALRODORLogic(larrItemNum, "None")
                     If lobjitem.strItemNum = strNull Then
@@ -584,6 +583,7 @@ Public Class clsDESelItems
                         lrowItem.Item(enumDTColumns.inteColItem) = lobjitem.strItemNum
                     End If
                 Else
+                    lrowItem.Item(enumDTColumns.inteColItem) = pobj.Item(lintLine).mstrItemNo
                     lobjitem = objSettings.objItems.FindWhseItem(objSettings.strDefaultWarehouse, pobj.Item(lintLine).mstrItemNo)
                 End If
                 If lobjitem.strItemDesc = strNull Then
