@@ -18,14 +18,14 @@ Public Class ScanTests
     End Sub
 
     ''' <summary>
-    ''' ITEMS.DAT with the items given as number (6) and description, warehouse "01", status A and
-    ''' standard unit 1; SCANS.DAT maps UPC 012345678905 to item 100002; CUSTS.DAT holds 001234.
+    ''' ITEMS.DAT with the items given as number (6) and description, in OrderTests' record form
+    ''' with status A; SCANS.DAT maps UPC 012345678905 to item 100002; CUSTS.DAT holds 001234.
     ''' </summary>
     Friend Shared Sub WriteItems(ParamArray pstrItems() As String)
         Directory.CreateDirectory(objSettings.strLocalImportPath)
-        File.WriteAllLines(objSettings.strItemPathFile, pstrItems.Select(Function(s) ("IB01    " & s.Substring(0, 6) & s.Substring(6).PadRight(35)).PadRight(190) & "A1"))
+        File.WriteAllLines(objSettings.strItemPathFile, pstrItems.Select(Function(s) OrderTests.ItemRecord(s.Substring(0, 6), s.Substring(6), "A")))
         File.WriteAllText(objSettings.strUPCPathFile, "012345678905   100002100000000001A" & vbCrLf)
-        File.WriteAllText(objSettings.strCustomerPathFile, "CU001234" & "Corner Store".PadRight(109) & vbCrLf)
+        File.WriteAllLines(objSettings.strCustomerPathFile, {OrderTests.CustRecord("001234", "Corner Store", "DAYTON", "000042")})
     End Sub
 
     ''' <summary>A file of scans for the Opticon stand-in, one "symbology,barcode" a line.</summary>
