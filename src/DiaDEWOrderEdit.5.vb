@@ -32,7 +32,7 @@ Partial Public Class DiaDEWOrderEdit
                 strHeader &= "***" & "Barcode: " & strBarCode & "::" & strReadableSymbology & vbCrLf
                 ' Try to assume the following logic:
                 If DetermineScannedItem(i) = True Then
-                    strNewItemNo = strBarCode
+                    strNewItemNo = strBarCode.Trim
                     intNewUnit = DetermineScannedUnit(i)
                     intNewQty = DetermineScannedQty(i)
                     objItem = New clsDEItem

@@ -447,7 +447,7 @@ Public Class DiaDEWPassthrough
             For intBarcode As Integer = 1 To mclsBarCodes.barCodes.Count
                 strBarcode = mclsBarCodes.barCodes(intBarcode).barcode
                 Dim strSymbology As String = mclsBarCodes.barCodes(intBarcode).readableSymbology
-                strItem = strBarcode
+                strItem = strBarcode.Trim
                 Select Case strSymbology.ToUpper
                     Case "CODE 39"
                         'code39 is the only bar code format that will allow for a prefix used for quantity

@@ -81,7 +81,14 @@ Public Class FrmDEWMain
 
     Private Sub BtnSendOrders_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendOrders.Click
         Me.Cursor = Cursors.WaitCursor
-        lblStatus.Text = If(objSettings.ExportOrders(), "Orders sent.", "Orders not sent: " & objSettings.strError)
+        If objSettings.ExportOrders() Then
+            ' As in Pass-through, the receive file's code advances after a successful export.
+            objSettings.strRCVCode = Val(objSettings.strRCVCode) + 1
+            objSettings.SaveModeSettings()
+            lblStatus.Text = "Orders sent."
+        Else
+            lblStatus.Text = "Orders not sent: " & objSettings.strError
+        End If
         Me.Cursor = Cursors.Default
         LoadOrders()
     End Sub

@@ -119,13 +119,14 @@ Partial Public Class clsCALRODORExpressSettings
         Get
             ' Loads lazily whenever the cached value is zero or negative. If loading fails, 111111
             ' becomes the starting number and is kept in memory only; nothing is written until
-            ' SaveDACordSettings runs.
+            ' SaveDACordSettings runs. The stored -1 of a fresh set-up reads as 0, so the first
+            ' order is 1.
             If mintLastOrderNumber <= 0 Then
                 If LoadDACordSettings() = False Then
                     mintLastOrderNumber = 111111
                 End If
             End If
-            Return mintLastOrderNumber
+            Return Math.Max(mintLastOrderNumber, 0)
         End Get
         Set(ByVal value As Integer)
             mintLastOrderNumber = value

@@ -48,8 +48,8 @@ Public Class HistoryTests
                         End Sub))
                     h.btnCancel.PerformClick()
                 End Sub)
-        Assert.Equal({"001234 000000 O 002 00005 " & strSent}, rows)
-        Assert.Equal({"001234:ACME FOODS" & Space(25) & " 000000 Order", "000123 BLUE WIDGET 4", "000456 RED GADGET 1", "2/5"}, view)
+        Assert.Equal({"001234 000001 O 002 00005 " & strSent}, rows)
+        Assert.Equal({"001234:ACME FOODS" & Space(25) & " 000001 Order", "000123 BLUE WIDGET 4", "000456 RED GADGET 1", "2/5"}, view)
     End Sub
 
     <Fact>
@@ -57,9 +57,9 @@ Public Class HistoryTests
         OrderTests.Setup()
         Dim strSent = SentOrder("123", "4")
         History(Sub(h) h.btnCopy.PerformClick())
-        Assert.Equal({"H001234000001O00100004.ORD"}, OrderTests.OrderFiles())
-        Assert.Equal(File.ReadAllText(Path.Combine(Root, "SavedOrders", strSent)), OrderTests.OrderText("H001234000001O00100004.ORD"))
-        Assert.Equal(1, objSettings.intLastOrderNumber)
+        Assert.Equal({"H001234000002O00100004.ORD"}, OrderTests.OrderFiles())
+        Assert.Equal(File.ReadAllText(Path.Combine(Root, "SavedOrders", strSent)), OrderTests.OrderText("H001234000002O00100004.ORD"))
+        Assert.Equal(2, objSettings.intLastOrderNumber)
     End Sub
 
     <Fact>
@@ -79,7 +79,7 @@ Public Class HistoryTests
                     left.Add(h.dgOrders.RowCount.ToString)
                     h.btnCancel.PerformClick()
                 End Sub)
-        Assert.Equal({"000002", "000001", "2", "0"}, left)
+        Assert.Equal({"000003", "000002", "2", "0"}, left)
         Assert.Empty(Directory.GetFiles(Path.Combine(Root, "SavedOrders")))
     End Sub
 End Class

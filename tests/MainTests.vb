@@ -7,7 +7,8 @@ Public Class MainTests
 
     ''' <summary>
     ''' Send Orders: the X orders are merged into the RCV file sent to IN, then renamed S and moved to
-    ''' SavedOrders. While the host can't be reached, the orders stay pending.
+    ''' SavedOrders, and each successful send advances the RCV file's code. While the host can't be
+    ''' reached, the orders stay pending.
     ''' </summary>
     <Fact>
     Public Sub SendOrders()
@@ -18,6 +19,7 @@ Public Class MainTests
         Directory.CreateDirectory(objSettings.strLocalExportPath)
         File.WriteAllText(objSettings.strLocalExportPath & "\" & strOrder, "W" & vbCrLf & "H      00001234" & vbCrLf & "I000123       002+ 0000000 " & vbCrLf)
         File.Delete(Path.Combine(HostDir("IN"), "C001234A.100"))
+        File.Delete(Path.Combine(HostDir("IN"), "C001234A.101"))
         Dim strFailed As String = "", strSent As String = ""
         Run(Sub() Call New FrmDEWMain().ShowDialog(), Clicks(Of FrmDEWMain)(Sub(f)
                                                                               objSettings.strHostFTPPort = "1"
@@ -26,6 +28,8 @@ Public Class MainTests
                                                                               UseTestHost()
                                                                               f.btnSendOrders.PerformClick()
                                                                               strSent = f.lblStatus.Text & "|" & f.lstOrders.Items.Count
+                                                                              ' With nothing pending, the next send goes under the next code.
+                                                                              f.btnSendOrders.PerformClick()
                                                                           End Sub))
         Assert.StartsWith("Orders not sent: ", strFailed)
         Assert.EndsWith("|" & strOrder, strFailed)
@@ -33,6 +37,7 @@ Public Class MainTests
         Dim strRCV As String = File.ReadAllText(Path.Combine(HostDir("IN"), "C001234A.100"))
         Assert.StartsWith("H      00001234", strRCV)
         Assert.Contains(vbCrLf & "I000123       002+", strRCV)
+        Assert.Equal("", File.ReadAllText(Path.Combine(HostDir("IN"), "C001234A.101")))
         Assert.True(File.Exists(objSettings.strLocalSavePath & "\S" & strOrder.Substring(1)))
         Assert.Empty(Directory.GetFiles(objSettings.strLocalExportPath, "*.ORD"))
     End Sub

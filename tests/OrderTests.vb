@@ -146,7 +146,7 @@ Public Class OrderTests
         Assert.Equal("BLUE WIDGET", strDesc.Trim)
         Assert.Equal("0-Standard Sell|2-CS ", strUnits)
         Dim strFile = Assert.Single(OrderFiles())
-        Assert.Equal("X001234000000O00100004.ORD", strFile)
+        Assert.Equal("X001234000001O00100004.ORD", strFile)
         Assert.Contains("I000123       004+", OrderText(strFile))
         Assert.Equal({strFile}, frm.lstOrders.Items.Cast(Of String))
         frm.Close()
@@ -213,7 +213,7 @@ Public Class OrderTests
                  End Sub).Close()
         Assert.Equal("4", strShown)
         Dim strFile = Assert.Single(OrderFiles())
-        Assert.Equal("X001234000000O00200008.ORD", strFile)
+        Assert.Equal("X001234000001O00200008.ORD", strFile)
         Assert.Contains("I000123       007+", OrderText(strFile))
         Assert.Contains("I000456       001+", OrderText(strFile))
     End Sub
@@ -240,7 +240,7 @@ Public Class OrderTests
         End Try
         Assert.True(File.Exists(strCue), "no cue played")
         Assert.Equal(2, intRows)
-        Assert.Equal("X001234000000O00200006.ORD", Assert.Single(OrderFiles()))
+        Assert.Equal("X001234000001O00200006.ORD", Assert.Single(OrderFiles()))
     End Sub
 
     <Fact>
@@ -260,7 +260,7 @@ Public Class OrderTests
                  End Sub).Close()
         Assert.Contains(Messages, Function(m) m.Contains("This item is inactive"))
         Dim strFile = Assert.Single(OrderFiles())
-        Assert.Equal("X001234000000O00200003.ORD", strFile)
+        Assert.Equal("X001234000001O00200003.ORD", strFile)
         Assert.DoesNotContain("I000789", OrderText(strFile))
     End Sub
 
@@ -282,7 +282,7 @@ Public Class OrderTests
                  End Sub).Close()
         Assert.Equal("1/5", strCounts)
         Dim strFile = Assert.Single(OrderFiles())
-        Assert.Equal("X001234000000O00100005.ORD", strFile)
+        Assert.Equal("X001234000001O00100005.ORD", strFile)
         Assert.Equal({"I000123       005+ 0000000  "}, OrderText(strFile).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith("I")))
     End Sub
 
@@ -362,7 +362,7 @@ Public Class OrderTests
                      f.btnSave.PerformClick()
                  End Sub).Close()
         Dim strFile = Assert.Single(OrderFiles())
-        Assert.Equal("X001234000000C00100002.ORD", strFile)
+        Assert.Equal("X001234000001C00100002.ORD", strFile)
         Dim lines = OrderText(strFile).Split({vbCrLf}, StringSplitOptions.None)
         Assert.Equal("H      00001234  DAMAGED IN TRANSIT, RE       CRR123PO-0123456789012345678D", lines(1))
         Assert.Equal("I000123       002- 0000000  ", lines(2))
@@ -376,7 +376,7 @@ Public Class OrderTests
                      f.btnSave.PerformClick()
                  End Sub).Close()
         strFile = Assert.Single(OrderFiles())
-        Assert.Equal("X001234000001P00100003.ORD", strFile)
+        Assert.Equal("X001234000002P00100003.ORD", strFile)
         Assert.StartsWith("H      00001234  SHIP 123124DELIVER TO B      PREBOK", OrderText(strFile).Split({vbCrLf}, StringSplitOptions.None)(1))
     End Sub
 
@@ -390,7 +390,7 @@ Public Class OrderTests
                      f.btnSave.PerformClick()
                      f.btnSave.PerformClick()
                  End Sub).Close()
-        Assert.Equal({"H001234000000O00100002.ORD"}, OrderFiles())
+        Assert.Equal({"H001234000001O00100002.ORD"}, OrderFiles())
     End Sub
 
     <Fact>
@@ -442,7 +442,7 @@ Public Class OrderTests
         Assert.EndsWith("Order Edit", strTitle)
         Assert.Equal({"000123 BLUE WIDGET 4"}, lines)
         Dim strFile = Assert.Single(OrderFiles())
-        Assert.Equal("X001234000000O00200006.ORD", strFile)
+        Assert.Equal("X001234000001O00200006.ORD", strFile)
         Assert.Contains("I000123       005+", OrderText(strFile))
         Assert.Contains("I000456       001+", OrderText(strFile))
         Assert.Equal({strFile}, frm.lstOrders.Items.Cast(Of String))

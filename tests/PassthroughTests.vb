@@ -12,7 +12,6 @@ Public Class PassthroughTests
         objSettings.strHostUsername = Environment.GetEnvironmentVariable("FTP_USER")
         objSettings.strHostPassword = Environment.GetEnvironmentVariable("FTP_PASS")
         objSettings.strCustNo = "001234"
-        objSettings.intLastOrderNumber = 41
         objSettings.intScanType = 1
         objSettings.SaveCollectionDeviceSettings()
         ' The host holds the device file of an activated customer.
@@ -26,24 +25,27 @@ Public Class PassthroughTests
                            OnForm(Of DiaDEWPassthrough)(Sub(f)
                                                             f.btnGetLines.PerformClick()
                                                             strCounts = f.lblItemCnt.Text & " " & f.lblPieceCnt.Text & " " & f.lblSeqNo.Text
+                                                            ' The next order takes the next number.
+                                                            File.WriteAllText(objSettings.strPathFileLoadText, "100002 1" & vbLf)
+                                                            f.btnGetLines.PerformClick()
+                                                            strCounts &= " " & f.lblSeqNo.Text
                                                             ' The scan file was cleared, so another retrieval finds nothing.
                                                             f.BeginInvoke(Sub()
                                                                               f.btnGetLines.PerformClick()
                                                                               f.Close()
                                                                           End Sub)
                                                         End Sub))
-        Assert.Equal("3 9 42", strCounts)
+        Assert.Equal("3 9 1 2", strCounts)
         Assert.False(File.Exists(objSettings.strPathFileLoadText))
         Assert.Contains(Messages, Function(m) m.StartsWith("File NOT Found"))
-        Dim strSaved As String = File.ReadAllText(Path.Combine(objSettings.strLocalSavePath, "S001234000042O00300009.ORD"))
-        Dim strSent As String = File.ReadAllText(Directory.GetFiles(Path.Combine(strHost, "IN")).Single)
+        Dim strSaved As String = File.ReadAllText(Path.Combine(objSettings.strLocalSavePath, "S001234000001O00300009.ORD"))
+        Dim strSent As String = File.ReadAllText(Path.Combine(strHost, "IN", "C001234A.100"))
         For Each strOrder As String In {strSaved, strSent}
-            Dim arrLines() As String = strOrder.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(s) s.StartsWith("I")).ToArray
-            Assert.Equal(3, arrLines.Length)
-            Assert.StartsWith("I100001       004+", arrLines(0))
-            Assert.Matches("^I0?12345678905 *003\+", arrLines(1))
-            Assert.StartsWith("I100002       002+", arrLines(2))
+            ' The unknown code keeps every digit as scanned.
+            Assert.Equal({"I100001       004+ 0000000  ", "I012345678905 003+ 0000000  ", "I100002       002+ 0000000  "},
+                         strOrder.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(s) s.StartsWith("I")))
         Next
+        Assert.True(File.Exists(Path.Combine(objSettings.strLocalSavePath, "S001234000002O00100001.ORD")))
         Assert.Empty(Directory.GetFiles(objSettings.strLocalExportPath, "*.ORD"))
     End Sub
 End Class

@@ -118,7 +118,8 @@ Public Class ScanTests
         Fresh()
         WriteItems("100001Soap", "100002Towels")
         File.WriteAllText(objSettings.strPathFileLoadText, "100001" & vbTab & "3" & vbLf & "100002 2" & vbLf & "100001" & vbTab & "1" & vbLf)
-        File.WriteAllText(objSettings.strPathFileLoadCSV, "100002,5" & vbLf)
+        ' 777777 is in no item file.
+        File.WriteAllText(objSettings.strPathFileLoadCSV, "100002,5" & vbLf & "777777,2" & vbLf)
         Dim strOpticon As String = OpticonScans("UPC-A,012345678905", "CODE 39,Q5", "EAN-13,100001")
         Dim strMotorola As String = MotorolaScans("0A,012345678905", "01,Q3")
         objSettings.blnClearScanner = False
@@ -133,12 +134,13 @@ Public Class ScanTests
                                                     f.btnScannerClear.PerformClick()
                                                     lst.Add(File.Exists(objSettings.strPathFileLoadText) & " " & File.Exists(objSettings.strPathFileLoadCSV) & " " & (File.ReadAllText(strOpticon).Length > 0) & " " & File.Exists(strMotorola))
                                                 Next
-                                                f.BeginInvoke(New Action(AddressOf f.Close))
+                                                f.btnSave.PerformClick()
                                             End Sub))
         Assert.Equal({"100001x4 100002x2", "False True True True",
-                      "100001x4 100002x7", "False False True True",
-                      "100001x5 100002x12", "False False False True",
-                      "100001x5 100002x15", "False False False False"}, lst)
+                      "100001x4 100002x7 777777x2", "False False True True",
+                      "100001x5 100002x12 777777x2", "False False False True",
+                      "100001x5 100002x15 777777x2", "False False False False"}, lst)
+        Assert.Contains(vbCrLf & "I777777       002+", File.ReadAllText(Directory.GetFiles(objSettings.strLocalExportPath, "X*.ORD").Single))
     End Sub
 
     <Fact>

@@ -112,7 +112,7 @@ Public Class TelxonTests
         Assert.Equal("472,5 14720-6,2;100,3;", strLines)
         ' One file per order, each with the header and the lines of its own order.
         Dim lstFiles = main.lstOrders.Items.Cast(Of String).OrderBy(Function(n) n).Select(Function(n) File.ReadAllLines(objSettings.strLocalExportPath & "\" & n)).ToList
-        Assert.Equal(2, lstFiles.Count)
+        Assert.Equal({"H001234000001", "H001234000002"}, main.lstOrders.Items.Cast(Of String).Select(Function(n) n.Substring(0, 13)).OrderBy(Function(n) n))
         Assert.All(lstFiles, Sub(l) Assert.StartsWith("H12    00001234", l(1)))
         Assert.Equal({"I000472       0005 0000000  ", "I14720-6      0002 0000000  "}, lstFiles(0).Skip(2))
         Assert.Equal({"I000100       0003 0000000  "}, lstFiles(1).Skip(2))
