@@ -30,6 +30,10 @@ Public Class DiaDEWBluetooth
     End Sub
 
 
+    Private Sub frmBluetooth_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        mserialPort.Close()
+    End Sub
+
     Private Sub PopulateSerialPorts()
 
         Try
@@ -67,7 +71,7 @@ Public Class DiaDEWBluetooth
         Try
 
             Connect()
-            lbxCommMessages.Items.Add("Connected to port " & mstrPortName)
+            If mserialPort.IsOpen Then lbxCommMessages.Items.Add("Connected to port " & mserialPort.PortName)
             ' Rebuilding the list shows ports that appeared or vanished since load, then reselects
             ' the stored name.
             PopulateSerialPorts()
@@ -96,10 +100,10 @@ Public Class DiaDEWBluetooth
                     ' before opening.
                     .PortName = cbComPort.Text
                     .Open()
-                    lbxCommMessages.Items.Add("Connected to " & mstrPortName)
+                    lbxCommMessages.Items.Add("Connected to " & .PortName)
                 Else    '-------- it was open; time to disconnect
                     .Close()
-                    lbxCommMessages.Items.Add("Disconnected from " & mstrPortName)
+                    lbxCommMessages.Items.Add("Disconnected from " & .PortName)
                 End If
             End With
 
@@ -132,7 +136,7 @@ Public Class DiaDEWBluetooth
             ReceiveSerialData(msg)
 
         Catch ex As Exception
-            lbxCommMessages.Items.Add("error: mserialPort_DataReceived: " & ex.Message)
+            AddMessage("error: mserialPort_DataReceived: " & ex.Message)
         End Try
 
     End Sub
@@ -140,15 +144,22 @@ Public Class DiaDEWBluetooth
     Sub ReceiveSerialData(ByVal msg As String)
         ' Called from mserialPort_DataReceived(); adds the received data to the message list.
         Try
-            ' Turn off the cross-thread call check
-            Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
-            lbxCommMessages.Items.Add(msg)
+            ' Hand the data to the UI thread
+            AddMessage(msg)
 
         Catch ex As Exception
-            lbxCommMessages.Items.Add("error: ReceiveSerialData: " & ex.Message)
+            AddMessage("error: ReceiveSerialData: " & ex.Message)
         End Try
 
 
+    End Sub
+
+    Private Sub AddMessage(ByVal msg As String)
+        If lbxCommMessages.InvokeRequired Then
+            lbxCommMessages.BeginInvoke(New Action(Of String)(AddressOf AddMessage), msg)
+        Else
+            lbxCommMessages.Items.Add(msg)
+        End If
     End Sub
 
     Private Sub mserialPort_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles mserialPort.Disposed
@@ -165,18 +176,18 @@ Public Class DiaDEWBluetooth
     ''' </summary>
     Private Sub mserialPort_ErrorReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialErrorReceivedEventArgs) Handles mserialPort.ErrorReceived
         Try
-            lbxCommMessages.Items.Add("mserialPort_ErrorReceived")
+            AddMessage("mserialPort_ErrorReceived")
         Catch ex As Exception
-            lbxCommMessages.Items.Add("mserialPort_ErrorReceived " & ex.Message)
+            AddMessage("mserialPort_ErrorReceived " & ex.Message)
         End Try
 
     End Sub
 
     Private Sub mserialPort_PinChanged(ByVal sender As Object, ByVal e As System.IO.Ports.SerialPinChangedEventArgs) Handles mserialPort.PinChanged
         Try
-            lbxCommMessages.Items.Add("mserialPort_PinChanged")
+            AddMessage("mserialPort_PinChanged")
         Catch ex As Exception
-            lbxCommMessages.Items.Add("mserialPort_PinChanged " & ex.Message)
+            AddMessage("mserialPort_PinChanged " & ex.Message)
         End Try
 
     End Sub
