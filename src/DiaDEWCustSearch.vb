@@ -70,6 +70,7 @@ Public Class DiaDEWCustSearch
 
             ' Blocks until Me.Close is called from a double-click or the Exit button.
             Me.ShowDialog()
+            pobjSelCustomer = mobjSelCustomer
 
         Catch ex As Exception
             mstrError = ex.Message
@@ -151,7 +152,7 @@ Public Class DiaDEWCustSearch
             End If
 
             mobjFilteredCustomers = New clsCALRODORCustomers
-            For intIdx As Integer = 0 To CInt(mobjCustomers.Count)
+            For intIdx As Integer = 1 To CInt(mobjCustomers.Count)
                 lstrSearch = txtCustNo.Text.Trim
                 ' An empty box is skipped, so it places no restriction on that field.
                 If lstrSearch.Length > 0 Then
@@ -438,7 +439,7 @@ Public Class DiaDEWCustSearch
 
     ''' <summary>
     ''' Shows the wait cursor while the filter and the grid rebuild run. The cursor is set back to
-    ''' the arrow only when both steps finish.
+    ''' the arrow when both steps finish or when either one fails.
     ''' </summary>
     Private Function FillCustomerGrid() As Boolean
 
@@ -446,7 +447,9 @@ Public Class DiaDEWCustSearch
 
             Me.Cursor = Cursors.WaitCursor
 
-            FilterCustomers()
+            If Not FilterCustomers() Then
+                Throw New Exception(mstrError)
+            End If
 
             If Not RefreshGrid() Then
                 Throw New Exception(mstrError)
@@ -457,6 +460,7 @@ Public Class DiaDEWCustSearch
             Return True
 
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
             mstrError = ex.Message
             strMessage(mstrError, 1)
             Return False
