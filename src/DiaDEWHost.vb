@@ -18,10 +18,14 @@ Public Class DiaDEWHost
             ' the stored value before LoadUI assigns it again.
             Try
                 cboDownloadMethod.SelectedIndex = objSettings.intDownloadMethodIndex
-                cboUploadMethod.SelectedIndex = objSettings.intUploadMethodIndex
             Catch ex As Exception
                 mstrError = ex.Message
                 cboDownloadMethod.SelectedIndex = 0
+            End Try
+            Try
+                cboUploadMethod.SelectedIndex = objSettings.intUploadMethodIndex
+            Catch ex As Exception
+                mstrError = ex.Message
                 cboUploadMethod.SelectedIndex = 0
             End Try
 
@@ -48,11 +52,14 @@ Public Class DiaDEWHost
             StrMessage("")
 
             ' mblnChanged means the dialog is in edit mode, not that a field was edited. The
-            ' prompt appears whenever the dialog closes after Edit was clicked. e.Cancel is never
-            ' set, so the form closes whichever button is chosen.
+            ' prompt appears whenever the dialog closes after Edit was clicked. e.Cancel is set
+            ' only when the save does not complete; otherwise the form closes whichever button is chosen.
             If mblnChanged = True Then
                 If MsgBox("Changes haven't been saved", MsgBoxStyle.OkCancel, "Save Changes?") = MsgBoxResult.Ok Then
                     PerformSave()
+                    If mblnChanged = True Then
+                        e.Cancel = True
+                    End If
                 Else
                     ' In edit mode the Cancel button reads "&Cancel", so PerformCancel only resets
                     ' the buttons here and never calls Close again from inside Closing. Values
@@ -326,15 +333,16 @@ Public Class DiaDEWHost
             If objSettings.blnAdminMode = True Then
                 SetButtons(True)
             Else
-                Dim diaAdmin As New DiaDEWLogin
-                ' A successful login enables editing and sets admin mode for the rest of the
-                ' session, not just for this dialog.
-                If diaAdmin.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    SetButtons(True)
-                    objSettings.blnAdminMode = True
-                Else
-                    SetButtons(False)
-                End If
+                Using diaAdmin As New DiaDEWLogin
+                    ' A successful login enables editing and sets admin mode for the rest of the
+                    ' session, not just for this dialog.
+                    If diaAdmin.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        SetButtons(True)
+                        objSettings.blnAdminMode = True
+                    Else
+                        SetButtons(False)
+                    End If
+                End Using
             End If
 
             txtFTPSite.Focus()
@@ -515,9 +523,8 @@ Public Class DiaDEWHost
         Catch ex As Exception
             Cursor = Cursors.Arrow
             mstrError = ex.Message
-            ' This goes through StrMessage, so a missing help file is only logged, not shown in a
-            ' box.
-            StrMessage(mstrError, 1)
+            ' This goes through StrMessageBox, so a missing help file is shown in a box and logged.
+            StrMessageBox(mstrError, 1)
         End Try
 
 
@@ -556,6 +563,8 @@ Public Class DiaDEWHost
             End If
 
         Catch ex As Exception
+            mstrError = ex.Message
+            StrMessageBox(mstrError, 1)
 
 
         End Try
@@ -574,17 +583,20 @@ Public Class DiaDEWHost
             End If
 
         Catch ex As Exception
+            mstrError = ex.Message
+            StrMessageBox(mstrError, 1)
 
         End Try
     End Sub
 
 
     Private Sub BtnLogfile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogfile.Click
-        Dim diagLog As New DiaDEWLog
-        ' The log dialog shows strMessageDetail, which holds the detail from the last objSettings
-        ' operation.
-        diagLog.dialog_load(objSettings.strMessageDetail)
-        diagLog.ShowDialog()
+        Using diagLog As New DiaDEWLog
+            ' The log dialog shows strMessageDetail, which holds the detail from the last objSettings
+            ' operation.
+            diagLog.dialog_load(objSettings.strMessageDetail)
+            diagLog.ShowDialog()
+        End Using
 
     End Sub
 
