@@ -412,7 +412,9 @@ Public Class DiaDEWItemSearch
       btnFind.Cursor = Cursors.WaitCursor
 
       'Filter items
-      FilterItems()
+      If Not FilterItems() Then
+        Throw New Exception(mstrError)
+      End If
 
       'Update the grid
       If Not RefreshGrid() Then
@@ -565,7 +567,9 @@ Public Class DiaDEWItemSearch
       End If
 
       'Filter the collection
-      mobjItems.Filter(strFilter)
+      If Not mobjItems.Filter(strFilter) Then
+        Throw New Exception(mobjItems.strError)
+      End If
 
 
       'Retur success
