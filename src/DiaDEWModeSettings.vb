@@ -17,9 +17,9 @@ Public Class DiaDEWModeSettings
     Private Sub DiaDEWModeSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             strMessage("")
-            ' On failure LoadUI has already shown and stored its error; throwing here skips the
+            ' On failure LoadUI has already shown and stored its error; leaving here skips the
             ' success message.
-            If Not LoadUI() Then Throw New Exception(mstrError)
+            If Not LoadUI() Then Exit Sub
             strMessage("Mode settings loaded.")
         Catch ex As Exception
             mstrError = ex.Message
@@ -28,8 +28,8 @@ Public Class DiaDEWModeSettings
     End Sub
 
     ''' <summary>
-    ''' The close is never cancelled. After OK the settings are saved, and after Cancel edit mode is
-    ''' left. The form closes either way, even when the save fails.
+    ''' After OK the settings are saved, and after Cancel edit mode is left. The close is cancelled
+    ''' only when the save does not complete.
     ''' </summary>
     Private Sub DiaDEWModeSettings_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
@@ -37,6 +37,7 @@ Public Class DiaDEWModeSettings
             If mblnChanged Or mblnModeChanged Then
                 If MsgBox("Changes haven't been saved.  Click OK to save changes now.", MsgBoxStyle.OkCancel, "Save Changes?") = MsgBoxResult.Ok Then
                     PerformSave()
+                    If mblnChanged Or mblnModeChanged Then e.Cancel = True
                 Else
                     PerformCancel()
                 End If
@@ -98,6 +99,7 @@ Public Class DiaDEWModeSettings
         Catch ex As Exception
             mstrError = ex.Message
             strMessageBox(mstrError, 1)
+            SetButtons(False)
             mblnInitialLoad = False
             Return False
         End Try
@@ -469,8 +471,12 @@ Public Class DiaDEWModeSettings
             If btnCancel.Text = "E&xit" Then
                 Me.Close()
             Else
-                ' This leaves edit mode without reloading the controls from objSettings.
-                SetButtons(False)
+                ' This reloads the stored settings into objSettings and the controls, and leaves
+                ' edit mode. The numbers were copied into objSettings as typed; they are blanked
+                ' first so a number stored blank is not written back from the discarded edit.
+                objSettings.strCustNo = ""
+                objSettings.strSlsmnNo = ""
+                LoadUI()
             End If
         Catch ex As Exception
             mstrError = ex.Message
@@ -528,14 +534,15 @@ Public Class DiaDEWModeSettings
             If objSettings.blnAdminMode Then
                 SetButtons(True)
             Else
-                Dim objDiaLogin As New DiaDEWLogin
-                ' A cancelled or failed login keeps the form in view mode.
-                If objDiaLogin.ShowDialog() = DialogResult.OK Then
-                    SetButtons(True)
-                    objSettings.blnAdminMode = True
-                Else
-                    SetButtons(False)
-                End If
+                Using objDiaLogin As New DiaDEWLogin
+                    ' A cancelled or failed login keeps the form in view mode.
+                    If objDiaLogin.ShowDialog() = DialogResult.OK Then
+                        SetButtons(True)
+                        objSettings.blnAdminMode = True
+                    Else
+                        SetButtons(False)
+                    End If
+                End Using
             End If
             cboMode.Focus()
         Catch ex As Exception
@@ -678,9 +685,7 @@ Public Class DiaDEWModeSettings
         Catch ex As Exception
             Cursor = Cursors.Arrow
             mstrError = ex.Message
-            ' A missing help file goes through strMessage, so it is logged but not shown to the
-            ' user.
-            strMessage(mstrError, 1)
+            strMessageBox(mstrError, 1)
         End Try
 
 
