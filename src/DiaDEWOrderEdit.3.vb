@@ -25,7 +25,7 @@ Partial Public Class DiaDEWOrderEdit
         Const cstrNewCust As String = "Not In File"
 
         Try
-            strCustNo = txtCustNo.Text
+            strCustNo = txtCustNo.Text.Trim
             ' Val returns 0 for blank, non-numeric or all-zero input. In those cases the order
             ' controls stay disabled until a real customer number is entered.
             If Val(strCustNo) = 0 Then
@@ -46,6 +46,7 @@ Partial Public Class DiaDEWOrderEdit
             If mobjCustomer.mstrCustNumber <> strNull Then
                 ' found customer
                 intFoundInd = cboCustomer.FindString(mobjCustomer.mstrCustNumber)
+                If intFoundInd < 0 Then intFoundInd = FindCustomerEntry(mobjCustomer.mstrCustNumber)
                 If intFoundInd >= 0 Then
                     ' new customer is in combo box. Select it.
                     cboCustomer.SelectedIndex = intFoundInd
@@ -78,6 +79,14 @@ Partial Public Class DiaDEWOrderEdit
         End Try
 
     End Sub
+
+    Private Function FindCustomerEntry(ByVal pstrCustNo As String) As Integer
+        Dim intIdx As Integer
+        For intIdx = 0 To cboCustomer.Items.Count - 1
+            If cboCustomer.GetItemText(cboCustomer.Items(intIdx)).TrimEnd.EndsWith(":" & pstrCustNo.Trim) Then Return intIdx
+        Next
+        Return -1
+    End Function
 
     ''' <summary>
     ''' Disables or enables the header, totals, item entry and scanner buttons together, so no order
@@ -619,7 +628,7 @@ Partial Public Class DiaDEWOrderEdit
         Try
             strItemNo = txtItemNo.Text.Trim
             txtQty.Focus()
-            txtQty.Select(0, strItemNo.Length)
+            txtQty.Select(0, txtQty.Text.Length)
             ' An empty item number skips the lookup but still moves focus to the quantity box.
             If strItemNo.Length > 0 Then
                 GetItemDetails()
@@ -662,7 +671,7 @@ Partial Public Class DiaDEWOrderEdit
                 ' as digits only.
                 Case "0"c To "9"c
                     ' if these characters then continue.
-                    If strItemNo.Length < intMaxLength Then
+                    If strItemNo.Length - txtItemNo.SelectionLength < intMaxLength Then
                         ' data is ok to compare
                     Else
                         ' data is bad
@@ -790,11 +799,10 @@ Partial Public Class DiaDEWOrderEdit
             If pobjItem.strU4ss = "Y" AndAlso pobjItem.strStdSell.Trim <> "4" Then
                 cboItemUnit.Items.Add("4-" & pobjItem.strUM4)
             End If
-            ' Index 1 is whichever entry was added second, so it is the unit 1 entry only when
-            ' that entry was added. With only the standard entry present, this assignment throws
-            ' and the error is shown through the catch.
-            If cboUnit.SelectedItem = "Unit 1" Then
-                cboItemUnit.SelectedIndex = 1
+            ' The unit 1 entry is found by its "1-" prefix. When unit 1 is not listed, the
+            ' standard entry is selected.
+            If cboUnit.SelectedItem = "Unit 1" AndAlso cboItemUnit.FindString("1-") >= 0 Then
+                cboItemUnit.SelectedIndex = cboItemUnit.FindString("1-")
             Else
                 cboItemUnit.SelectedIndex = 0
             End If
@@ -900,7 +908,7 @@ Partial Public Class DiaDEWOrderEdit
                     e.Handled = True
                 Case "0"c To "9"c
                     ' if these characters then continue.
-                    If strQty.Length < intMaxLength Then
+                    If strQty.Length - txtQty.SelectionLength < intMaxLength Then
                         ' data is ok to compare
                     Else
                         ' data is bad
