@@ -427,7 +427,7 @@ Partial Public Class DiaDEWOrderEdit
                 Exit Sub
             End If
 
-            PerformSave()
+            If PerformSave() = False Then Exit Sub
 
             Me.Close()
         Catch excError As Exception
@@ -480,6 +480,7 @@ Partial Public Class DiaDEWOrderEdit
 
             Return True
         Catch excError As Exception
+            btnSave.Cursor = Cursors.Arrow
             mstrError = excError.Message
             strMessage(mstrError, 1)
             Return False
