@@ -29,17 +29,27 @@ Public Class DiaDEWOrderLine
             ' LoadUI reports failure through mstrError, so rethrowing lands in the outer catch and
             ' the dialog is never shown.
             If LoadUI() = False Then Throw New Exception(mstrError)
+            Dim strOrigQty As String = mobjItem.strQty
+            Dim strOrigUnit As String = mobjItem.strUnit
+            Dim strOrigPrice As String = mobjItem.strPrice
+            Dim strOrigCR As String = mobjItem.strCR
             ' Blocks until PerformSave or Cancel closes the form.
             ShowDialog()
 
             If mblnSAved = True Then
                 ' The caller's variable is only reassigned after Save; Cancel leaves it as passed.
                 pobjItem = mobjItem
+            Else
+                mobjItem.strQty = strOrigQty
+                mobjItem.strUnit = strOrigUnit
+                mobjItem.strPrice = strOrigPrice
+                mobjItem.strCR = strOrigCR
             End If
 
         Catch ex As Exception
             mstrError = ex.Message
             lblMessage.Text = mstrError
+            Throw
         End Try
     End Sub
 
@@ -266,9 +276,10 @@ Public Class DiaDEWOrderLine
                     ' Enter is swallowed here because KeyDown has already acted on it.
                     e.Handled = True
                 Case "1", "2", "3", "4", "5", "6", "7", "8", "9", "0"
-                    ' The length is taken before the new digit is added, so three existing
-                    ' characters mean the fourth is refused and the quantity tops out at 999.
-                    If strText.Length >= intLimit Then 'exceeded text length so reject
+                    ' The length is taken before the new digit is added, less any selected text it
+                    ' replaces, so three remaining characters mean the fourth is refused and the
+                    ' quantity tops out at 999.
+                    If strText.Length - txtQty.SelectionLength >= intLimit Then 'exceeded text length so reject
                         Beep()
                         e.Handled = True
                         strMessage(strMsg & " cannot be greater than " & intLimit.ToString & " digits.")
@@ -351,7 +362,7 @@ Public Class DiaDEWOrderLine
                 Case ChrW(Keys.Enter)
                     e.Handled = True
                 Case "1", "2", "3", "4", "5", "6", "7", "8", "9", "0"
-                    If strText.Length >= intLimit Then 'exceeded text length so reject
+                    If strText.Length - txtPrice.SelectionLength >= intLimit Then 'exceeded text length so reject
                         Beep()
                         e.Handled = True
                         strMessage(strMsg & " cannot be greater than " & intLimit.ToString & " digits.")
@@ -434,8 +445,8 @@ Public Class DiaDEWOrderLine
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Try
             lblMessage.Text = ""
-            ' Validated handlers may already have written edited fields into mobjItem; Cancel only
-            ' stops the hand-back in Dialog_Load.
+            ' Validated handlers may already have written edited fields into mobjItem; Dialog_Load
+            ' puts the passed values back when this flag is False.
             mblnSAved = False
             Me.Close()
         Catch ex As Exception
@@ -460,6 +471,13 @@ Public Class DiaDEWOrderLine
         'Actions a save after all validation done
         Try
             lblMessage.Text = ""
+            If Val(txtQty.Text.Trim) = 0 Then
+                Beep()
+                strMessage("Invalid quantity", 0)
+                txtQty.Focus()
+                txtQty.SelectAll()
+                Exit Sub
+            End If
             Me.Cursor = Cursors.WaitCursor
 
             ' Tells Dialog_Load to hand mobjItem back to the caller.
