@@ -55,7 +55,7 @@ Public Class DiaDEWOrderView
             mstrFilename = pstrFilename
 
             ' If any load step fails, ShowDialog is never reached, so the dialog does not open;
-            ' the message is left in mstrError and lblMessage only.
+            ' the message is shown in a message box.
             If LoadUI() = False Then Throw New Exception(mstrError)
 
             Me.ShowDialog()
@@ -63,6 +63,7 @@ Public Class DiaDEWOrderView
         Catch ex As Exception
             mstrError = ex.Message
             lblMessage.Text = mstrError
+            MessageBox.Show(mstrError, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
