@@ -457,10 +457,10 @@ Public Class DiaDEWSettings
             Try
                 ' The host box may hold "name:password". A first part of 9 characters selects the
                 ' first fixed host and folder and the SL local paths. A first part of 7 characters
-                ' selects the second host and the CALRODOR paths. Any other length keeps the text as
-                ' the host name.
+                ' selects the second host and the CALRODOR paths. Text with no colon, or any other
+                ' length, keeps the text as the host name.
                 Dim strFtpSplit() As String = objSettings.strHostFTPSite.Split(":"c)
-                If strFtpSplit(0).Trim.Length = 9 Then
+                If strFtpSplit.Length > 1 AndAlso strFtpSplit(0).Trim.Length = 9 Then
                     objSettings.strHostFTPSite = "ftp1.example"
                     objSettings.strHostCALRODORFolder = "/SLExpress"
                     objSettings.strHostUsername = strFtpSplit(0).Trim
@@ -469,7 +469,7 @@ Public Class DiaDEWSettings
                     objSettings.strLocalImportPath = "C:\SL\FilesToImport"
                     objSettings.strLocalSavePath = "C:\SL\SavedOrders"
                     objSettings.SaveHostConnectSettings()
-                ElseIf strFtpSplit(0).Trim.Length = 7 Then
+                ElseIf strFtpSplit.Length > 1 AndAlso strFtpSplit(0).Trim.Length = 7 Then
                     objSettings.strHostFTPSite = "ftp2.example"
                     objSettings.strHostUsername = strFtpSplit(0).Trim
                     objSettings.strHostPassword = strFtpSplit(1).Trim
