@@ -361,10 +361,10 @@ Public Class DiaDEWViewHistory
             strNewOrderNo = strNewOrderNo.Replace(" ", "0")
             '
             Dim strOldFilename As String = mstrSelOrderFilename
-            ' Example: with intLastOrderNumber 41 the new number is "000042", and every occurrence
-            ' of the selected sequence text in the name becomes "000042". The first character is
+            ' Example: with intLastOrderNumber 41 the new number is "000042", and the sequence
+            ' field (characters 7-12) of the name becomes "000042". The first character is
             ' then forced to "H" for the copy in the export folder.
-            Dim strNewFileName As String = mstrSelOrderFilename.Replace(mstrSelOrderNo, strNewOrderNo)
+            Dim strNewFileName As String = mstrSelOrderFilename.Remove(7, 6).Insert(7, strNewOrderNo)
             strNewFileName = "H" & strNewFileName.Substring(1, strNewFileName.Length - 1)
             '
             Dim sourceFileName As String = objSettings.strLocalSavePath & "\" & strOldFilename
@@ -492,7 +492,7 @@ Public Class DiaDEWViewHistory
             strNewOrderNo = strNewOrderNo.Replace(" ", "0")
             '
             Dim strOldFilename As String = mstrSelOrderFilename
-            Dim strNewFileName As String = mstrSelOrderFilename.Replace(mstrSelOrderNo, strNewOrderNo)
+            Dim strNewFileName As String = mstrSelOrderFilename.Remove(7, 6).Insert(7, strNewOrderNo)
             strNewFileName = "H" & strNewFileName.Substring(1, strNewFileName.Length - 1)
             '
             Dim sourceFileName As String = objSettings.strLocalSavePath & "\" & strOldFilename
@@ -534,7 +534,7 @@ Public Class DiaDEWViewHistory
         'Purpose: select current order based on selected rowindex or defaulting to last row
         Try
             'Get selected order from grid
-            If mintSelOrderRow < 0 Then mintSelOrderRow = dgOrders.Rows.Count - 1
+            If mintSelOrderRow < 0 Or mintSelOrderRow >= dgOrders.Rows.Count Then mintSelOrderRow = dgOrders.Rows.Count - 1
             Dim intRow As Integer = mintSelOrderRow
             If dgOrders.Rows.Count = 0 Then Throw New Exception("There are no orders to view.")
             If intRow < 0 Then Throw New Exception("Select an order to view.")
