@@ -116,8 +116,7 @@ Public Class clsCALRODORCustomers
 					objRecord.mstrTopic = strTempSub.PadLeft(objRecord.mintTopicLength)
 					If objRecord.mstrTopic <> "CU" Then Continue Do
 				Catch exc As Exception
-					' A line shorter than two characters is skipped here, while the other loaders
-					' stop reading at such a line.
+					' A line shorter than two characters is skipped, as in the other loaders.
 					Continue Do
 				End Try
 				
@@ -179,7 +178,7 @@ Public Class clsCALRODORCustomers
 					strTempSub = strLine.Substring(intSubStrStartPos, objRecord.mintSlsmnNoLength)
 					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
 				Catch exc As Exception
-					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
+					objRecord.mstrSlsmnNo = strLine.Substring(Math.Min(intSubStrStartPos, strLine.Length)).PadRight(objRecord.mintSlsmnNoLength)
 				End Try
 				
 				' The number is compared exactly as stored, all 6 characters. Unlike FindCustomer,
@@ -223,9 +222,8 @@ Public Class clsCALRODORCustomers
 					objRecord.mstrTopic = strTempSub.PadLeft(objRecord.mintTopicLength)
 					If objRecord.mstrTopic <> "CU" Then Continue Do
 				Catch exc As Exception
-					' Exit Do ends the whole read, so records after a blank or short line are not
-					' loaded, yet the method still returns True.
-					Exit Do
+					' A blank or short line is skipped and reading goes on with the next line.
+					Continue Do
 				End Try
 				
 				'Customer Number
@@ -286,7 +284,7 @@ Public Class clsCALRODORCustomers
 					strTempSub = strLine.Substring(intSubStrStartPos, objRecord.mintSlsmnNoLength)
 					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
 				Catch exc As Exception
-					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
+					objRecord.mstrSlsmnNo = strLine.Substring(Math.Min(intSubStrStartPos, strLine.Length)).PadRight(objRecord.mintSlsmnNoLength)
 				End Try
 				
 				' Pads on the right to the 6-character field width, so "42" becomes "42    " and
@@ -329,8 +327,8 @@ Public Class clsCALRODORCustomers
 					objRecord.mstrTopic = strTempSub.PadLeft(objRecord.mintTopicLength)
 					If objRecord.mstrTopic <> "CU" Then Continue Do
 				Catch exc As Exception
-					' As in getObjectsForSlsmn, a short line ends the read.
-					Exit Do
+					' A blank or short line is skipped and reading goes on with the next line.
+					Continue Do
 				End Try
 				
 				'Customer Number
@@ -391,7 +389,7 @@ Public Class clsCALRODORCustomers
 					strTempSub = strLine.Substring(intSubStrStartPos, objRecord.mintSlsmnNoLength)
 					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
 				Catch exc As Exception
-					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
+					objRecord.mstrSlsmnNo = strLine.Substring(Math.Min(intSubStrStartPos, strLine.Length)).PadRight(objRecord.mintSlsmnNoLength)
 				End Try
 				
 				' The list to match against comes from objSettings.strCorpCustNos, not from a
@@ -437,7 +435,7 @@ Public Class clsCALRODORCustomers
 					objRecord.mstrTopic = strTempSub.PadLeft(objRecord.mintTopicLength)
 					If objRecord.mstrTopic <> "CU" Then Continue Do
 				Catch exc As Exception
-					Exit Do
+					Continue Do
 				End Try
 				
 				'Customer Number
@@ -498,7 +496,7 @@ Public Class clsCALRODORCustomers
 					strTempSub = strLine.Substring(intSubStrStartPos, objRecord.mintSlsmnNoLength)
 					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
 				Catch exc As Exception
-					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
+					objRecord.mstrSlsmnNo = strLine.Substring(Math.Min(intSubStrStartPos, strLine.Length)).PadRight(objRecord.mintSlsmnNoLength)
 				End Try
 				
 				Call Add(objRecord)
