@@ -42,6 +42,7 @@ Public Class clsCALRODOREvents
             If mblnWriteToLog Then
                 objEventLog.WriteEntry(pstrMessage, pintType, pintEventID)
             End If
+            Return True
         Catch ex As Exception
             mstrError = ex.Message
         End Try
@@ -59,6 +60,7 @@ Public Class clsCALRODOREvents
                     objEventLog.WriteEntry(pstrMessage, EventLogEntryType.Information, pintEventID)
                 End If
             End If
+            Return True
         Catch ex As Exception
             mstrError = ex.Message
         End Try
