@@ -12,6 +12,7 @@ Partial Public Class clsCALRODORExpressSettings
             Select Case strParam
                 Case "Mode"
                     If Not SetRegistryValueWithEncryption(mstrRegNmMode, arrValues(1), mstrError) Then Throw New Exception(mstrError)
+                    mstrMode = arrValues(1)
                 Case "ModeIndex"
                     If Not SetRegistryValueWithEncryption(mstrRegNmModeIndex, arrValues(1), mstrError) Then Throw New Exception(mstrError)
                     mintModeIndex = arrValues(1)
@@ -358,21 +359,21 @@ Partial Public Class clsCALRODORExpressSettings
             Dim strSourceFile As String = strHostCALRODORFolderDevices & "/" & strRCVDataFilename
             If mstrHostCALRODORFolder.Trim.Length = 0 Then strSourceFile = strRCVDataFilename
 
-            IO.File.Copy(strDownloadFile, strCopyFile, True)
+            If IO.File.Exists(strDownloadFile) Then IO.File.Copy(strDownloadFile, strCopyFile, True)
 
             mstrMessage = ""
             mstrError = ""
-            Dim strSourceURL As String = "ftp://" & objSettings.strHostFTPSite & "/" & objSettings.strHostCALRODORFolder & "/"
-            If modDACglobals.objSettings.mstrHostFTPPort.Trim.Length > 0 Then
-                strSourceURL = "ftp://" & objSettings.strHostFTPSite & ":" & objSettings.mstrHostFTPPort.Trim & "/" & objSettings.strHostCALRODORFolder & "/"
+            Dim strSourceURL As String = "ftp://" & objSettings.strHostFTPSite & "/" & strSourceFile.Substring(0, strSourceFile.Length - strRCVDataFilename.Length)
+            If modDACglobals.objSettings.mstrHostFTPPort.Trim.Length > 0 AndAlso objSettings.mstrHostFTPPort.Trim <> "0" Then
+                strSourceURL = "ftp://" & objSettings.strHostFTPSite & ":" & objSettings.mstrHostFTPPort.Trim & "/" & strSourceFile.Substring(0, strSourceFile.Length - strRCVDataFilename.Length)
             End If
-            Dim strDestPath As String = objSettings.strTestPathFile
-            Dim strDestFile As String = objSettings.strTestFile
+            Dim strDestPath As String = strDownloadFile
+            Dim strDestFile As String = strRCVDataFilename
 
             If DownloadViaFTP(strSourceURL, strDestPath, strDestFile, mstrError, Not pblnDebug) Then
                 mstrMessage = "Downloaded DAT file. "
             Else
-                IO.File.Copy(strCopyFile, strDownloadFile, True)
+                If IO.File.Exists(strCopyFile) Then IO.File.Copy(strCopyFile, strDownloadFile, True)
                 Throw New Exception("Could not download DAT file. " & mstrError)
             End If
 
