@@ -826,6 +826,7 @@ Partial Public Class clsCALRODORExpressSettings
                 For Each dra In diar1
 
                     'Run through da files
+                    If dra.Name.StartsWith("H") Then Continue For
                     strDestFileName = dra.Name.Substring(1, dra.Name.Length - 1)
                     strDestFileName = "S" & strDestFileName
                     dra.MoveTo(strLocalExportPath & "\" & strDestFileName)
