@@ -408,12 +408,12 @@ Partial Public Class clsCALRODORExpressSettings
 			End If
 
 			If File.Exists(mstrLogoIconFile) Then
-				' Once strLogoIconFile has been set, this flag is never cleared here. So every
-				' later read builds a new Icon from disk, while before any set the first Icon
-				' loaded is reused.
+				' After strLogoIconFile is set, the next read builds a new Icon from disk and
+				' clears this flag, so later reads reuse that Icon.
 				If mblnLogoIconChanged Then
 					gico = Nothing
 					gico = New System.Drawing.Icon(mstrLogoIconFile)
+					mblnLogoIconChanged = False
 				Else
 					If gico Is Nothing Then gico = New System.Drawing.Icon(mstrLogoIconFile)
 				End If
