@@ -151,14 +151,16 @@ Partial Public Class clsCALRODORExpressSettings
             mstrMessage = ""
 
             ' When CreateLocalDeviceFile returns False (code in use or an error), the upload is
-            ' skipped. The outcome is then carried only in mstrMessage or mstrError, and this
-            ' method still returns True.
+            ' skipped. The outcome is then carried in mstrMessage or mstrError, and this
+            ' method returns False.
             If CreateLocalDeviceFile() Then
                 mstrMessage.ToString()
                 ' The local DAT is uploaded on every test that passes, including when it already
                 ' existed locally.
                 If Not SendLocalDeviceFile() Then Throw New Exception("Could not send device file to remote server.")
                 mstrMessage.ToString()
+            Else
+                Return False
             End If
 
             Return True
@@ -244,9 +246,9 @@ Partial Public Class clsCALRODORExpressSettings
             'construct the full path to the library folder on the host system
             strRCVPath = "ftp://" & strHostFTPSite & "/" & strHostCALRODORFolderDevices & "/"
 
-            ' Any non-blank port is put into the URL, with no special case for 21 as
+            ' Any non-blank port other than 0 is put into the URL, with no special case for 21 as
             ' ReplaceRemoteDATFile has.
-            If mstrHostFTPPort.Trim.Length > 0 Then
+            If mstrHostFTPPort.Trim.Length > 0 AndAlso mstrHostFTPPort.Trim() <> "0" Then
                 strRCVPath = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim() & "/" & strHostCALRODORFolderDevices & "/"
             End If
 
@@ -490,7 +492,7 @@ Partial Public Class clsCALRODORExpressSettings
             mstrMessage = ""
 
             strMessage = strMessage & "on " & Now
-            strMessage = strMessage & "by " & Application.LocalUserAppDataPath & vbCrLf
+            strMessage = strMessage & " by " & Application.LocalUserAppDataPath & vbCrLf
             ' The caller's text gets no trailing line break, so the next append continues on the
             ' same line.
             strMessage = strMessage & "***" & pstrMessage
