@@ -102,9 +102,9 @@ Public Class clsCALRODOROrders
                     End If
 
                 Catch ex As Exception
-                    ' A line shorter than the record type field, including a blank line, stops
-                    ' reading the rest of the file. Orders added before that point are kept.
-                    Exit Do
+                    ' A line shorter than the record type field, including a blank line, is
+                    ' skipped and reading continues with the next line.
+                    Continue Do
                 End Try
                 Try
                     intCursorPos = intCursorPos + objOrder.mintRcdTypeLength
@@ -112,10 +112,9 @@ Public Class clsCALRODOROrders
                     objOrder.mstrSlsmnNo = strTemp.PadLeft(objOrder.mintSlsmnNoLength)
 
                 Catch ex As Exception
-                    ' On a short line this field takes the text of the last slice that succeeded,
-                    ' because strTemp still holds it. The cursor still advances by the full field
-                    ' width.
-                    objOrder.mstrSlsmnNo = strTemp.PadLeft(objOrder.mintSlsmnNoLength)
+                    ' On a short line this field is left blank. The cursor still advances by the
+                    ' full field width.
+                    objOrder.mstrSlsmnNo = "".PadLeft(objOrder.mintSlsmnNoLength)
                 End Try
                 Try
                     intCursorPos = intCursorPos + objOrder.mintSlsmnNoLength
@@ -123,7 +122,7 @@ Public Class clsCALRODOROrders
                     objOrder.mstrZeroes = strTemp.PadLeft(objOrder.mintZeroesLength)
 
                 Catch ex As Exception
-                    objOrder.mstrZeroes = strTemp.PadLeft(objOrder.mintZeroesLength)
+                    objOrder.mstrZeroes = "".PadLeft(objOrder.mintZeroesLength)
                 End Try
                 Try
                     intCursorPos = intCursorPos + objOrder.mintZeroesLength
@@ -131,7 +130,7 @@ Public Class clsCALRODOROrders
                     objOrder.mstrCustNumber = strTemp.PadLeft(objOrder.mintCustNumberLength)
 
                 Catch ex As Exception
-                    objOrder.mstrCustNumber = strTemp.PadLeft(objOrder.mintCustNumberLength)
+                    objOrder.mstrCustNumber = "".PadLeft(objOrder.mintCustNumberLength)
                 End Try
                 Try
                     intCursorPos = intCursorPos + objOrder.mintCustNumberLength
@@ -139,7 +138,7 @@ Public Class clsCALRODOROrders
                     objOrder.mstrShipTo = strTemp.PadLeft(objOrder.mintShipToLength)
 
                 Catch ex As Exception
-                    objOrder.mstrShipTo = strTemp.PadLeft(objOrder.mintShipToLength)
+                    objOrder.mstrShipTo = "".PadLeft(objOrder.mintShipToLength)
                 End Try
                 Try
                     intCursorPos = intCursorPos + objOrder.mintShipToLength
@@ -147,7 +146,7 @@ Public Class clsCALRODOROrders
                     objOrder.mstrMessage = strTemp.PadLeft(objOrder.mintMessageLength)
 
                 Catch ex As Exception
-                    objOrder.mstrMessage = strTemp.PadLeft(objOrder.mintMessageLength)
+                    objOrder.mstrMessage = "".PadLeft(objOrder.mintMessageLength)
                 End Try
                 Try
                     intCursorPos = intCursorPos + objOrder.mintMessageLength
@@ -155,7 +154,7 @@ Public Class clsCALRODOROrders
                     objOrder.mstrCreateDate = strTemp.PadLeft(objOrder.mintCreateDateLength)
 
                 Catch ex As Exception
-                    objOrder.mstrCreateDate = strTemp.PadLeft(objOrder.mintCreateDateLength)
+                    objOrder.mstrCreateDate = "".PadLeft(objOrder.mintCreateDateLength)
                 End Try
                 Try
                     intCursorPos = intCursorPos + objOrder.mintCreateDateLength
@@ -163,7 +162,7 @@ Public Class clsCALRODOROrders
                     objOrder.mstrRoute = strTemp.PadLeft(objOrder.mintRouteLength)
 
                 Catch ex As Exception
-                    objOrder.mstrRoute = strTemp.PadLeft(objOrder.mintRouteLength)
+                    objOrder.mstrRoute = "".PadLeft(objOrder.mintRouteLength)
                 End Try
                 Try
                     intCursorPos = intCursorPos + objOrder.mintRouteLength
@@ -171,7 +170,7 @@ Public Class clsCALRODOROrders
                     objOrder.mstrPONumber = strTemp.PadLeft(objOrder.mintPONumberLength)
 
                 Catch ex As Exception
-                    objOrder.mstrPONumber = strTemp.PadLeft(objOrder.mintPONumberLength)
+                    objOrder.mstrPONumber = "".PadLeft(objOrder.mintPONumberLength)
                 End Try
                 'add object to collection
                 Me.Add(objOrder)
@@ -181,7 +180,12 @@ Public Class clsCALRODOROrders
             Return True
         Catch ex As Exception
 
-            mstrError &= "::getObjects-" & ex.Message
+            If mblnError = True Then
+                mstrError &= "::getObjects-" & ex.Message
+            Else
+                mblnError = True
+                mstrError = "getObjects-" & ex.Message
+            End If
             Return False
         End Try
 
