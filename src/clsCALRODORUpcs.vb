@@ -89,7 +89,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrUPCcode = strColumn.PadLeft( _
                                 objUpc.mintUPCcodeLength)
                 Catch
-                    objUpc.mstrUPCcode = strColumn
+                    objUpc.mstrUPCcode = tailOf(strLine, intIndex)
                 End Try
 
                 ' Get ItemNo of object.
@@ -102,7 +102,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrItemNo = strColumn.PadLeft( _
                                 objUpc.mintItemNoLength)
                 Catch
-                    objUpc.mstrItemNo = strColumn.PadLeft( _
+                    objUpc.mstrItemNo = tailOf(strLine, intIndex).PadLeft( _
                                 objUpc.mintItemNoLength)
                 End Try
 
@@ -114,7 +114,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrUnit = strColumn.PadLeft( _
                                 objUpc.mintUnitLength)
                 Catch
-                    objUpc.mstrUnit = strColumn.PadLeft( _
+                    objUpc.mstrUnit = tailOf(strLine, intIndex).PadLeft( _
                                 objUpc.mintUnitLength)
                 End Try
 
@@ -126,7 +126,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrEffDate = strColumn.PadLeft( _
                                 objUpc.mintEffDateLength)
                 Catch
-                    objUpc.mstrEffDate = strColumn.PadLeft( _
+                    objUpc.mstrEffDate = tailOf(strLine, intIndex).PadLeft( _
                                 objUpc.mintEffDateLength)
                 End Try
 
@@ -138,7 +138,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrSeqNo = strColumn.PadLeft( _
                                 objUpc.mintSeqNoLength)
                 Catch
-                    objUpc.mstrSeqNo = strColumn.PadLeft( _
+                    objUpc.mstrSeqNo = tailOf(strLine, intIndex).PadLeft( _
                                 objUpc.mintSeqNoLength)
                 End Try
 
@@ -150,7 +150,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrStatus = strColumn.PadLeft( _
                                 objUpc.mintStatusLength)
                 Catch
-                    objUpc.mstrStatus = strColumn.PadLeft( _
+                    objUpc.mstrStatus = tailOf(strLine, intIndex).PadLeft( _
                                 objUpc.mintStatusLength)
                 End Try
 
@@ -168,6 +168,11 @@ Public Class clsCALRODORUpcs
         End Try
     End Function
 
+    Private Function tailOf(ByVal pstrLine As String, ByVal pintIndex As Integer) As String
+        If pstrLine Is Nothing OrElse pintIndex >= pstrLine.Length Then Return ""
+        Return pstrLine.Substring(pintIndex)
+    End Function
+
     Public Function FindUPC(ByVal pstrUPC As String) As _
     clsDACUPC
         Try
@@ -181,7 +186,8 @@ Public Class clsCALRODORUpcs
             If mcol.Count = 0 Then
                 ' First time here.
                 If Not Me.getObjects(objSettings.strUPCPathFile) Then
-                    mstrError = "Can't load UPC file"
+                    mblnError = True
+                    mstrError &= "::Can't load UPC file"
                 End If
             End If
             Dim obj As clsDACUPC
