@@ -100,6 +100,7 @@ Public Class clsDACdeals
     ''' deal number at 2 and a six-character customer or item code at 8.
     ''' </summary>
     Public Function getObjects(ByVal pstrPathFile As String) As Boolean
+        Dim objStream As System.IO.StreamReader = Nothing
         Try
 
             Dim objDeal As clsCALRODORDeal
@@ -108,7 +109,6 @@ Public Class clsDACdeals
             Dim strData As String = ""
             Dim dteData As Date = dteNull
 
-            Dim objStream As System.IO.StreamReader
             objStream = System.IO.File.OpenText(pstrPathFile)
             While objStream.Peek <> -1
                 objDeal = New clsCALRODORDeal
@@ -164,9 +164,9 @@ Public Class clsDACdeals
                         Continue While
                     End If
                 Catch ex As Exception
-                    ' A line too short for its topic or code ends the read. Any lines after it are
-                    ' skipped, and the function still returns True.
-                    Exit While
+                    ' A line too short for its topic or code is skipped, and the read goes on with
+                    ' the next line.
+                    Continue While
                 End Try
                 'Read Deal Number
                 Try
@@ -175,7 +175,7 @@ Public Class clsDACdeals
                     strData = strLine.Substring(intStart, objDeal.mintDealNumberLength)
                     objDeal.mstrDealNumber = strData.PadLeft(objDeal.mintDealNumberLength)
                 Catch ex As Exception
-                    objDeal.mstrDealNumber = strData.PadLeft(objDeal.mintDealNumberLength)
+                    objDeal.mstrDealNumber = Mid(strLine, intStart + 1).PadLeft(objDeal.mintDealNumberLength)
 
                 End Try
                 'Read Deal
@@ -184,7 +184,7 @@ Public Class clsDACdeals
                     strData = strLine.Substring(intStart, objDeal.mintDealLength)
                     objDeal.mstrDeal = strData.PadLeft(objDeal.mintDealLength)
                 Catch ex As Exception
-                    objDeal.mstrDeal = strData.PadLeft(objDeal.mintDealLength)
+                    objDeal.mstrDeal = Mid(strLine, intStart + 1).PadLeft(objDeal.mintDealLength)
                 End Try
                 'Read Start
                 Try
@@ -193,7 +193,7 @@ Public Class clsDACdeals
                     dteData = FormatCALRODORDateToDate(strData)
                     objDeal.mstrStart = dteData.Date
                 Catch ex As Exception
-                    objDeal.mstrStart = (FormatCALRODORDateToDate(strData)).ToString
+                    objDeal.mstrStart = (FormatCALRODORDateToDate(Mid(strLine, intStart + 1))).ToString
                 End Try
                 'Read End
                 Try
@@ -202,7 +202,7 @@ Public Class clsDACdeals
                     dteData = FormatCALRODORDateToDate(strData)
                     objDeal.mstrEnd = dteData.Date
                 Catch ex As Exception
-                    objDeal.mstrEnd = (FormatCALRODORDateToDate(strData)).ToString
+                    objDeal.mstrEnd = (FormatCALRODORDateToDate(Mid(strLine, intStart + 1))).ToString
                 End Try
 
                 Add(objDeal)
@@ -211,6 +211,7 @@ Public Class clsDACdeals
             objStream.Close()
             Return True
         Catch ex As Exception
+            If objStream IsNot Nothing Then objStream.Close()
             mstrError += "::getObjects-" + ex.Message
             Return False
         End Try
