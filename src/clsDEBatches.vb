@@ -36,7 +36,7 @@ Public Class clsDEBatches
         Get
             If mdt Is Nothing Then
                 mdt = New DataTable
-                Load(mstrFilename)
+                Load(mstrLocalFile)
             End If
             Return mdt
         End Get
@@ -125,7 +125,7 @@ Public Class clsDEBatches
             End If
             If mdt.Rows.Count = 0 Then
                 ' Load the table from the database.
-                Me.Load(mstrFilename)
+                Me.Load(mstrLocalFile)
             End If
             dr = mdt.Rows(pintIndex)
             objItem.Fill(dr)
@@ -140,18 +140,23 @@ Public Class clsDEBatches
     As String) As Boolean
         Dim intIndex As Integer
         Try
-            ' Columns are added on every call, so a second load into the same table fails here on
-            ' the duplicate names.
-            For intIndex = 0 To 3
-                mdt.Columns.Add(strBDTColumn(intIndex))
-            Next intIndex
+            ' Columns are added only to a table that has none, so a second load reuses them.
+            If mdt.Columns.Count = 0 Then
+                For intIndex = 0 To 3
+                    mdt.Columns.Add(strBDTColumn(intIndex))
+                Next intIndex
+            End If
         Catch excep As Exception
             mstrError = "Error: InternalLoad - " & _
                 "problem with columns. " & excep.Message
             Return False
         End Try
         Try
-            Me.InternalLoadFromFile(pstrFilename)
+            If Not Me.InternalLoadFromFile(pstrFilename) Then
+                mstrError = "Error: InternalLoad - " & _
+                    "problem with Item.DAT file. " & mstrError
+                Return False
+            End If
         Catch excep As Exception
             mstrError = "Error: InternalLoad - " & _
                 "problem with Item.DAT file. " & excep.Message
@@ -194,10 +199,9 @@ Public Class clsDEBatches
                                     Continue For
                                 End If
                             Catch
-                                ' A line shorter than the first field, such as an empty one, ends
-                                ' the whole read. Later lines are ignored and True is still
-                                ' returned.
-                                Exit Do
+                                ' A line shorter than the first field, such as an empty one, is
+                                ' skipped, and the read goes on with the next line.
+                                Continue Do
                             End Try
                         End If
 
