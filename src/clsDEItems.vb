@@ -305,6 +305,7 @@ Public Class clsDEItems
                         Return objReturnItem
                     Else
                         'drop down - more work to be done
+                        tstrBarcode = strOriginalString
                     End If
                 End If
             End If
@@ -319,9 +320,8 @@ Public Class clsDEItems
                     If Not tstrBarcode.Length = 0 Then
                         objParsedUPC = objSettings.objScans.FindUPC(tstrBarcode)
                         If Not objParsedUPC.mstrItemNo = strNull Then
-                            tstrBarcode = objParsedUPC.mstrItemNo
                             'Do direct lookup of this id
-                            objReturnItem = objSettings.objItems.FindItem(tstrBarcode)
+                            objReturnItem = objSettings.objItems.FindItem(objParsedUPC.mstrItemNo)
                             If Not objReturnItem.blnNewItem Then
                                 Return objReturnItem
                             End If
@@ -330,9 +330,8 @@ Public Class clsDEItems
                         If Not tstrBarcode.Length = 0 Then
                             objParsedUPC = objSettings.objScans.FindUPC(tstrBarcode)
                             If Not objParsedUPC.mstrItemNo = strNull Then
-                                tstrBarcode = objParsedUPC.mstrItemNo
                                 'Do direct lookup of this id
-                                objReturnItem = objSettings.objItems.FindItem(tstrBarcode)
+                                objReturnItem = objSettings.objItems.FindItem(objParsedUPC.mstrItemNo)
                                 If Not objReturnItem.blnNewItem Then
                                     Return objReturnItem
                                 End If
@@ -381,6 +380,7 @@ Public Class clsDEItems
                             Else
                                 'not found revert to original for rest
                                 tstrBarcode = strOriginalString
+                                objReturnItem.blnNewItem = True
                                 Return objReturnItem
                             End If
 
@@ -412,9 +412,8 @@ ParseTheCode:
                     If Not tstrBarcode.Length = 0 Then
                         objParsedUPC = objSettings.objScans.FindUPC(tstrBarcode)
                         If Not objParsedUPC.mstrItemNo = strNull Then
-                            tstrBarcode = objParsedUPC.mstrItemNo
                             'Do direct lookup of this id
-                            objReturnItem = objSettings.objItems.FindItem(tstrBarcode)
+                            objReturnItem = objSettings.objItems.FindItem(objParsedUPC.mstrItemNo)
                             If Not objReturnItem.blnNewItem Then
                                 Return objReturnItem
                             End If
@@ -663,11 +662,13 @@ ParseTheCode:
             Dim intPos As Integer = 0
 
             'Set up table columns
-            For intPos = 0 To 28
-                ' Adding a column by name creates a string column. These 29 names must line up
-                ' with the 29 widths the parser reads.
-                mdtItems.Columns.Add(strIDTColumn(intPos))
-            Next intPos
+            If mdtItems.Columns.Count = 0 Then
+                For intPos = 0 To 28
+                    ' Adding a column by name creates a string column. These 29 names must line up
+                    ' with the 29 widths the parser reads.
+                    mdtItems.Columns.Add(strIDTColumn(intPos))
+                Next intPos
+            End If
 
         Catch ex As Exception
 
@@ -675,8 +676,12 @@ ParseTheCode:
             Return False
         End Try
 
+        Dim blnFileRead As Boolean = True
         Try
-            InternalLoadItemsFromFile(mstrItemsPathFile)
+            If Not InternalLoadItemsFromFile(mstrItemsPathFile) Then
+                mstrError = "Error: InternalLoadItems - problem with Item.DAT file. " & mstrError
+                blnFileRead = False
+            End If
 
         Catch ex As Exception
             mstrError = "Error: InternalLoadItems - problem with Item.DAT file. " & ex.Message
@@ -699,7 +704,7 @@ ParseTheCode:
             Return False
         End Try
 
-        Return True
+        Return blnFileRead
     End Function
 
     ''' <summary>
@@ -746,8 +751,8 @@ ParseTheCode:
                                 Continue For
                             Catch ex As Exception
                                 ' A line too short to hold the header field, such as a blank line,
-                                ' ends the whole load, and no later record in the file is read.
-                                Exit While
+                                ' is skipped, and the load goes on with the next line.
+                                Continue While
                             End Try
                         ElseIf i = 1 Then
                             Try
