@@ -279,10 +279,9 @@ Public Class clsDESelItems
             Dim lrowItem As DataRow
             lrowItem = mdtItems.NewRow
             lrowItem.Item(enumDTColumns.inteColLine) = mdtItems.Rows.Count + 1
-            ' The default warehouse is stored unpadded here, so unless it already fills the column
-            ' width, the padded lookups in FindItemUnit and the quantity methods do not match this
-            ' row.
-            lrowItem.Item(enumDTColumns.inteColWhseCd) = objSettings.strDefaultWarehouse
+            ' The default warehouse is stored padded to the column width, the form used by the
+            ' padded lookups in FindItemUnit and the quantity methods.
+            lrowItem.Item(enumDTColumns.inteColWhseCd) = objSettings.strDefaultWarehouse.PadRight(CInt(Val(mstrDTColumnLength(enumDTColumns.inteColWhseCd))))
             lrowItem.Item(enumDTColumns.inteColItem) = pstrItemNo
             lrowItem.Item(enumDTColumns.inteColUnit) = pstrUnit
             lrowItem.Item(enumDTColumns.inteColQty) = pstrQty
@@ -316,8 +315,7 @@ Public Class clsDESelItems
                 LoadItems()
             End If
             lrowItem = mdtItems.Rows.Find(larrKey)
-            ' Retry with the warehouse code unpadded, the form that AddNew and
-            ' InternalLoadItemLines store.
+            ' Retry with the warehouse code unpadded.
             If lrowItem Is Nothing Then
                 larrKey(0) = objSettings.strDefaultWarehouse
                 larrKey(1) = pstrItemNum.PadLeft(CInt(Val(mstrDTColumnLength(enumDTColumns.inteColItem))), CChar("0"))
@@ -326,6 +324,7 @@ Public Class clsDESelItems
                 If lrowItem Is Nothing Then
                     Throw New Exception("not found")
                 End If
+                lrowItem.Item(enumDTColumns.inteColQty) = Val(lrowItem.Item(enumDTColumns.inteColQty)) + Val(pstrQty)
             Else
                 ' Adds to the stored quantity: 4 plus 3 gives 7. Val reads text that does not
                 ' start with a number as 0.
@@ -563,7 +562,7 @@ Public Class clsDESelItems
             For lintLine = 1 To pobj.Count()
                 lrowItem = mdtItems.NewRow
                 lrowItem.Item(enumDTColumns.inteColLine) = mdtItems.Rows.Count + 1
-                lrowItem.Item(enumDTColumns.inteColWhseCd) = objSettings.strDefaultWarehouse
+                lrowItem.Item(enumDTColumns.inteColWhseCd) = objSettings.strDefaultWarehouse.PadRight(CInt(Val(mstrDTColumnLength(enumDTColumns.inteColWhseCd))))
                 ' The item number is the order line's item number followed by its filler.
                 larrItemNum = pobj.Item(lintLine).mstrItemNo & pobj.Item(lintLine).mstrFiller
                 lrowItem.Item(enumDTColumns.inteColItem) = larrItemNum
