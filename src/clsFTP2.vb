@@ -14,21 +14,21 @@ Public Class clsFTP2
     Private mstrError As String = ""
 
     Private Structure FILETIME
-        Dim dwLowDateTime As Int64
-        Dim dwHighDateTime As Int64
+        Dim dwLowDateTime As Int32
+        Dim dwHighDateTime As Int32
     End Structure
 
     Private Structure WIN32_FIND_DATA
-        Dim dwFileAttributes As Int64
+        Dim dwFileAttributes As Int32
         Dim ftCreationTime As FILETIME
         Dim ftLastAccessTime As FILETIME
         Dim ftLastWriteTime As FILETIME
-        Dim nFileSizeHigh As Int64
-        Dim nFileSizeLow As Int64
-        Dim dwReserved0 As Int64
-        Dim dwReserved1 As Int64
-        Dim cFileName As String ' Not MAX_PATH
-        Dim cAlternate As String
+        Dim nFileSizeHigh As Int32
+        Dim nFileSizeLow As Int32
+        Dim dwReserved0 As Int32
+        Dim dwReserved1 As Int32
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Dim cFileName As String ' MAX_PATH
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=14)> Dim cAlternate As String
     End Structure
 
     ' Transfer types
@@ -49,10 +49,10 @@ Public Class clsFTP2
     '
     Const PassiveConnection = True
     '
-    Private Declare Function InternetCloseHandle Lib "wininet" (ByRef hInet As Long) As Long
+    Private Declare Function InternetCloseHandle Lib "wininet" (ByVal hInet As Integer) As Integer
     '
-    Private Declare Function InternetConnect Lib "wininet.dll" Alias "InternetConnectA" (ByVal hInternetSession As Long, ByVal sServerName As String, ByVal nServerPort As Integer, ByVal sUserName As String, ByVal sPassword As String, ByVal lService As Long, ByVal lFlags As Long, ByVal lContext As Long) As Long
-    Private Declare Function InternetOpen Lib "wininet.dll" Alias "InternetOpenA" (ByVal sAgent As String, ByVal lAccessType As Long, ByVal sProxyName As String, ByVal sProxyBypass As String, ByVal lFlags As Long) As Long
+    Private Declare Function InternetConnect Lib "wininet.dll" Alias "InternetConnectA" (ByVal hInternetSession As Integer, ByVal sServerName As String, ByVal nServerPort As Integer, ByVal sUserName As String, ByVal sPassword As String, ByVal lService As Integer, ByVal lFlags As Integer, ByVal lContext As Integer) As Integer
+    Private Declare Function InternetOpen Lib "wininet.dll" Alias "InternetOpenA" (ByVal sAgent As String, ByVal lAccessType As Integer, ByVal sProxyName As String, ByVal sProxyBypass As String, ByVal lFlags As Integer) As Integer
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Declare Function FtpSetCurrentDirectory Lib "wininet.dll" Alias "FtpSetCurrentDirectoryA" (ByVal hFtpSession As Long, ByVal lpszDirectory As String) As Boolean
     Private Declare Function FtpGetCurrentDirectory Lib "wininet.dll" Alias "FtpGetCurrentDirectoryA" (ByVal hFtpSession As Long, ByVal lpszCurrentDirectory As String, ByVal lpdwCurrentDirectory As Long) As Long
@@ -66,7 +66,7 @@ Public Class clsFTP2
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Declare Function InternetGetLastResponseInfo Lib "wininet.dll" Alias "InternetGetLastResponseInfoA" (ByVal lpdwError As Long, ByVal lpszBuffer As String, ByVal lpdwBufferLength As Long) As Boolean
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    Private Declare Function FtpFindFirstFile Lib "wininet.dll" Alias "FtpFindFirstFileA" (ByVal hFtpSession As Long, ByVal lpszSearchFile As String, ByVal lpFindFileData As WIN32_FIND_DATA, ByVal dwFlags As Long, ByVal dwContent As Long) As Long
+    Private Declare Function FtpFindFirstFile Lib "wininet.dll" Alias "FtpFindFirstFileA" (ByVal hFtpSession As Integer, ByVal lpszSearchFile As String, ByRef lpFindFileData As WIN32_FIND_DATA, ByVal dwFlags As Integer, ByVal dwContent As Integer) As Integer
     Private Declare Function InternetFindNextFile Lib "wininet.dll" Alias "InternetFindNextFileA" (ByVal hFind As Long, ByVal lpvFindData As WIN32_FIND_DATA) As Long
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
@@ -76,8 +76,8 @@ Public Class clsFTP2
         ' also returns False, because the Boolean result defaults to False.
         Try
 
-            Dim hInternet As Long
-            Dim hConnection As Long
+            Dim hInternet As Integer
+            Dim hConnection As Integer
             Dim lRemoteFile As WIN32_FIND_DATA
             ''''''''''''''''''''''''
             Dim strSite As String
@@ -116,17 +116,24 @@ Public Class clsFTP2
             '
             If hConnection = 0 Then
                 MsgBox("InternetConnect FAILED.")
+                InternetCloseHandle(hInternet)
                 Exit Function
             End If
 
             ' The "*" pattern matches every entry in the current remote folder, but only the first
             ' match is used.
-            If FtpFindFirstFile(hConnection, "*", lRemoteFile, 0, 0) = 0 Then
+            Dim hFind As Integer = FtpFindFirstFile(hConnection, "*", lRemoteFile, 0, 0)
+            If hFind = 0 Then
                 MsgBox("FtpFindFirstFile FAILED.")
+                InternetCloseHandle(hConnection)
+                InternetCloseHandle(hInternet)
                 Exit Function
             End If
 
             MsgBox(lRemoteFile.cFileName)
+            InternetCloseHandle(hFind)
+            InternetCloseHandle(hConnection)
+            InternetCloseHandle(hInternet)
 
 
             DownloadNow = True
@@ -313,6 +320,7 @@ Public Class cFtp
             ' Releases the session handle when the connection fails, so a failed Open keeps no
             ' connection open.
             InternetCloseHandle(hInternet)
+            hInternet = 0
             Return False
         End If
 
@@ -348,10 +356,14 @@ Public Class cFtp
         End If
 
         hFileDest = CreateFile(stDst, GENERIC_WRITE, FILE_SHARE_WRITE, Nothing, OPEN_EXISTING, FILE_ATTRIBUTE_NORMAL, Nothing)
-        If hFileDest = 0 Then
+        If hFileDest = -1 Then
             Return True
         End If
         lpCreationTime = SetTime(oDate)
+        Dim pTime As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(nSize)
+        System.Runtime.InteropServices.Marshal.StructureToPtr(lpCreationTime, pTime, False)
+        SetFileTime(hFileDest, 0, 0, pTime)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pTime)
         CloseHandle(hFileDest)
         Return True
     End Function
@@ -481,6 +493,11 @@ Public Class cFtp
         GetTime = GetTime.AddYears(1600)
     End Function
     Private Function SetTime(ByVal oTime As Date) As FILETIME
+        Dim ft As FILETIME
+        Dim nT64 As Int64 = oTime.Ticks - New Date(1601, 1, 1).Ticks
+        ft.dwLowDateTime = CUInt(nT64 And &HFFFFFFFFL)
+        ft.dwHighDateTime = CUInt((nT64 >> 32) And &HFFFFFFFFL)
+        Return ft
     End Function
 
     ''' <summary>
