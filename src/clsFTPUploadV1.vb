@@ -62,14 +62,10 @@ Public Class clsFTPUploadV1
             If pstrFile.ToUpper = "TEST.DAT" Then
                 pstrFile = "test" & Now.Millisecond & ".dat"
                 pstrPathFile = objSettings.strLocalExportPath & "\" & pstrFile
+                ' Only the test file is created with one timestamp line, so there is something to send.
+                If Not File.Exists(pstrPathFile) Then File.WriteAllText(pstrPathFile, "test on " & Now)
             End If
             pstrLog &= "pPathFile=" & pstrPathFile & vbCrLf
-
-            ' A missing file of any name, not only the test file, is created with one timestamp
-            ' line, so there is always something to send.
-            If Not File.Exists(pstrPathFile) Then
-                File.WriteAllText(pstrPathFile, "test on " & Now)
-            End If
 
             pstrLog &= "pFile=" & pstrFile & vbCrLf
 
@@ -99,7 +95,12 @@ Public Class clsFTPUploadV1
 
             pstrLog &= "Upload File (" & pstrFile & ")" & vbCrLf
             Dim s As Stream = ftp.GetRequestStream()
-            s.Write(bytes, 0, bytes.Length)
+            Try
+                s.Write(bytes, 0, bytes.Length)
+            Catch
+                s.Dispose()
+                Throw
+            End Try
 
             pstrLog &= WriteStreamToLogFile(s)
 
