@@ -49,8 +49,8 @@ Public Class clsFTPUploadV3
             Dim strCmd As String = "Cmd.exe"
             ' /c closes the console when ftp ends. In debug, /k leaves it open so the session can
             ' be inspected.
-            Dim strArgs As String = "/c " & "ftp -s:" & strScriptPathFile & " " & objSettings.strHostFTPSite
-            If pblnDebug Then strArgs = "/k " & "ftp -s:" & strScriptPathFile & " " & objSettings.strHostFTPSite
+            Dim strArgs As String = "/c " & "ftp -s:""" & strScriptPathFile & """ " & objSettings.strHostFTPSite
+            If pblnDebug Then strArgs = "/k " & "ftp -s:""" & strScriptPathFile & """ " & objSettings.strHostFTPSite
 
             With mtShellAndWait
                 .bNoTerminate = False
@@ -80,7 +80,7 @@ Public Class clsFTPUploadV3
 
             ShellAndWait(mtShellAndWait)
 
-            If Not pblnDebug Then DeleteFile(strTestPathFile)
+            If Not pblnDebug AndAlso IO.File.Exists(strTestPathFile) Then DeleteFile(strTestPathFile)
             DeleteFile(strScriptPathFile)
 
             ' The ShellAndWait result is not checked, so True only means no exception was raised.
@@ -105,8 +105,8 @@ Public Class clsFTPUploadV3
 
             'Create batch file to start FTP and pass in scripting file
             Dim strCmd As String = "Cmd.exe"
-            Dim strArgs As String = "/c " & "ftp -s:" & strScriptPathFile & " " & objSettings.strHostFTPSite
-            If pblnDebug Then strArgs = "/k " & "ftp -s:" & strScriptPathFile & " " & objSettings.strHostFTPSite
+            Dim strArgs As String = "/c " & "ftp -s:""" & strScriptPathFile & """ " & objSettings.strHostFTPSite
+            If pblnDebug Then strArgs = "/k " & "ftp -s:""" & strScriptPathFile & """ " & objSettings.strHostFTPSite
 
             With mtShellAndWait
                 .bNoTerminate = False
@@ -179,7 +179,7 @@ Public Class clsFTPUploadV3
         Try
 
             'Test file needs to be created for process
-            If pstrPathFile.ToUpper.IndexOf("TEST.DAT") > 0 Then
+            If IO.Path.GetFileName(pstrPathFile).ToUpper = "TEST.DAT" Then
 
                 If IO.File.Exists(pstrPathFile) Then
                     Try
@@ -196,7 +196,7 @@ Public Class clsFTPUploadV3
                 System.IO.File.WriteAllText(pstrPathFile, strTextScript)
 
             ElseIf Not IO.File.Exists(pstrPathFile) Then
-                ' Caught below, so no script is written. Upload still runs ftp.
+                ' Rethrown below, so no script is written and Upload returns False.
                 Throw New Exception("The file doesn't exist, file not sent: " & pstrPathFile)
             End If
 
@@ -225,6 +225,7 @@ Public Class clsFTPUploadV3
 
         Catch ex As Exception
             mstrError = ex.Message
+            Throw
         End Try
 
     End Sub
@@ -233,7 +234,7 @@ Public Class clsFTPUploadV3
         Try
 
             'Test file needs to be created for process
-            If pstrPathFile.ToUpper.IndexOf("TEST.DAT") > 0 Then
+            If IO.Path.GetFileName(pstrPathFile).ToUpper = "TEST.DAT" Then
 
                 If IO.File.Exists(pstrPathFile) Then
                     Try
@@ -284,6 +285,7 @@ Public Class clsFTPUploadV3
 
         Catch ex As Exception
             mstrError = ex.Message
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -325,8 +327,8 @@ Public Class clsFTPUploadV3
 
             'Create batch file to start FTP and pass in scripting file
             Dim strCmd As String = "Cmd.exe"
-            Dim strArgs As String = "/c " & "ftp -s:" & strScriptPathFile & " " & objSettings.strHostFTPSite
-            If pblnDebug Then strArgs = "/k " & "ftp -s:" & strScriptPathFile & " " & objSettings.strHostFTPSite
+            Dim strArgs As String = "/c " & "ftp -s:""" & strScriptPathFile & """ " & objSettings.strHostFTPSite
+            If pblnDebug Then strArgs = "/k " & "ftp -s:""" & strScriptPathFile & """ " & objSettings.strHostFTPSite
 
             With mtShellAndWait
                 .bNoTerminate = False
@@ -382,7 +384,7 @@ Public Class clsFTPUploadV3
         Try
 
             'File needs to be created for process
-            Dim strDebugPathFile As String = pstrPathFile.Replace(".", ".C")
+            Dim strDebugPathFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(pstrPathFile), IO.Path.GetFileName(pstrPathFile).Replace(".", ".C"))
             If IO.File.Exists(pstrPathFile) Then
                 IO.File.Delete(strDebugPathFile)
                 System.IO.File.Copy(pstrPathFile, strDebugPathFile)
@@ -408,6 +410,7 @@ Public Class clsFTPUploadV3
 
         Catch ex As Exception
             mstrError = ex.Message
+            Throw
         End Try
 
     End Sub
