@@ -91,6 +91,10 @@ Public Class clsFTPUploadV4
         Catch ex As Exception
             mstrError = ex.Message
             pstrLog = pstrLog & mstrError
+            Try
+                If ftps.IsConnected Then ftps.Close()
+            Catch
+            End Try
             Return False
         End Try
     End Function
@@ -102,6 +106,7 @@ Public Class clsFTPUploadV4
             ' close below.
             Dim blnIsConnected As Boolean = ftps.IsConnected
             Dim strFolder As String = ""
+            Dim blnTestFile As Boolean = (pstrFile.ToUpper = "TEST.DAT")
 
             'CHANGE THE REMOTE PATH FOR THE FILE IF NOT A DAT FILE
             If pstrFile.ToUpper = "TEST.DAT" Then ''''' FOR TESTING ONLY
@@ -126,9 +131,9 @@ Public Class clsFTPUploadV4
 
             pstrLog = pstrLog & "Upload to to Server: " & pstrPathFile & vbCrLf
 
-            ' Any missing local file, not only the test file, is created with a timestamp line so
-            ' the upload has something to send.
-            If Not File.Exists(pstrPathFile) Then
+            ' Only a missing test file is created with a timestamp line so the upload has
+            ' something to send.
+            If blnTestFile AndAlso Not File.Exists(pstrPathFile) Then
                 File.WriteAllText(pstrPathFile, "test on " & Now)
             End If
 
@@ -187,6 +192,10 @@ Public Class clsFTPUploadV4
         Catch ex As Exception
             mstrError = ex.Message
             pstrLog = pstrLog & mstrError
+            Try
+                If ftps.IsConnected Then ftps.Close()
+            Catch
+            End Try
             Return False
         End Try
     End Function
@@ -214,9 +223,9 @@ Public Class clsFTPUploadV4
             ftps.ServerAddress = objSettings.strHostFTPSite
             ftps.UserName = objSettings.strHostUsername
             ftps.Password = objSettings.strHostPassword
-            ' With a blank CALRODOR folder, ServerDirectory keeps whatever value the connection already
-            ' had.
-            If objSettings.strHostCALRODORFolder.Trim.Length > 0 Then ftps.ServerDirectory = objSettings.strHostCALRODORFolder
+            ' With a blank CALRODOR folder, ServerDirectory is cleared so no earlier folder is
+            ' carried over.
+            If objSettings.strHostCALRODORFolder.Trim.Length > 0 Then ftps.ServerDirectory = objSettings.strHostCALRODORFolder Else ftps.ServerDirectory = ""
             If objSettings.blnWriteToLog Then
                 EnterpriseDT.Net.Ftp.FTPConnection.LogLevel = EnterpriseDT.Util.Debug.LogLevel.Information
                 EnterpriseDT.Net.Ftp.FTPConnection.LogFile = "c:\CALRODOR\4FTPDownloadLog.txt"
@@ -258,6 +267,10 @@ Public Class clsFTPUploadV4
         Catch ex As Exception
             mstrError = ex.Message
             pstrLog = pstrLog & mstrError
+            Try
+                If ftps.IsConnected Then ftps.Close()
+            Catch
+            End Try
             Return False
         End Try
     End Function
@@ -319,6 +332,10 @@ Public Class clsFTPUploadV4
             Return True
         Catch ex As Exception
             mstrError = ex.Message
+            Try
+                If ftps.IsConnected Then ftps.Close()
+            Catch
+            End Try
             Return False
         End Try
     End Function
@@ -383,6 +400,10 @@ Public Class clsFTPUploadV4
             Return True
         Catch ex As Exception
             mstrError = ex.Message
+            Try
+                If ftps.IsConnected Then ftps.Close()
+            Catch
+            End Try
             Return False
         End Try
     End Function
