@@ -145,6 +145,7 @@ Public Class clsFTPUploadV5
             Else
                 mstrMessage &= "Failed to upload file." & vbCrLf
                 mstrMessageDetail = mftp.LastErrorText
+                DisconnectFromHost()
                 Throw New Exception(mstrMessage)
             End If
 
@@ -203,6 +204,7 @@ Public Class clsFTPUploadV5
             Else
                 mstrMessage &= "Failed to download file." & vbCrLf
                 mstrMessageDetail = mftp.LastErrorText
+                DisconnectFromHost()
                 Throw New Exception(mstrMessage)
             End If
 
@@ -257,6 +259,7 @@ Public Class clsFTPUploadV5
             Else
                 mstrMessage &= "Failed to delete file." & vbCrLf
                 mstrMessageDetail = mftp.LastErrorText
+                DisconnectFromHost()
                 Throw New Exception(mstrMessage)
             End If
 
@@ -353,6 +356,8 @@ Public Class clsFTPUploadV5
                 mftp.Ssl = True
                 mstrMessage &= "...Implicit SSL is " & mftp.Ssl & vbCrLf
             Else
+                mftp.AuthTls = False
+                mftp.Ssl = False
                 mstrMessage &= "...Auth TLS is off " & vbCrLf
                 mstrMessage &= "...Implicit SSL is off" & vbCrLf
                 mstrMessage &= "...using Standard FTP " & vbCrLf
@@ -615,6 +620,7 @@ Public Class clsFTPUploadV5
             Else
                 mstrMessage &= "Failed to load orders." & vbCrLf
                 mstrMessageDetail = mftp.LastErrorText
+                DisconnectFromHost()
                 Throw New Exception(mstrMessage)
             End If
 
