@@ -35,6 +35,8 @@ Public Class clsFTPUploadV6
             If HConnectHandel = 0 Then
                 iErrorCode = Err.LastDllError
                 sErrorDesc = TranslateErrorCode(Err.LastDllError)
+                InternetCloseHandle(hOpen)
+                hOpen = 0
             End If
 
             Return HConnectHandel
