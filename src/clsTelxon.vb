@@ -73,6 +73,7 @@ Public Class clsTelxon
             Catch objException As Exception
                 mstrError = objException.Message
             End Try
+            Me._bPortOpened = False
             ' Clears text from the previous session.
             mstrdata = ""
 
