@@ -511,31 +511,24 @@ Module modCALRODORUtilities
 
             response = DirectCast(request.GetResponse(), FtpWebResponse)
 
-            Dim responseStream As Stream = response.GetResponseStream()
+            Using response
+                Using responseStream As Stream = response.GetResponseStream()
+                    ' The body is copied byte for byte, overwriting any existing local file.
+                    Using writer As New FileStream(pstrPathFile, FileMode.Create, FileAccess.Write)
+                        Dim buffer(8191) As Byte
+                        Dim intRead As Integer = responseStream.Read(buffer, 0, buffer.Length)
+                        Do While intRead > 0
+                            writer.Write(buffer, 0, intRead)
+                            intRead = responseStream.Read(buffer, 0, buffer.Length)
+                        Loop
+                    End Using
+                End Using
 
-            Dim reader As New StreamReader(responseStream)
-            ' The body is decoded as text and trimmed. Leading and trailing whitespace from the
-            ' server file is lost, and binary content is altered by decoding.
-            Dim cont As String = reader.ReadToEnd.Trim
-            reader.Close()
-
-            ' Empty or whitespace-only content writes nothing, so an existing local file stays
-            ' untouched while the method still reports success.
-            If cont IsNot Nothing And cont.Length > 0 Then
-                Dim writer As New StreamWriter(pstrPathFile, False)
-                ' WriteLine adds one line ending, so the local file is the trimmed text plus CRLF.
-                ' It overwrites rather than appends because the append flag is False.
-                writer.WriteLine(cont)
-                writer.Close()
-            End If
-
-            If blnDialog Then
-                ' StatusDescription is the server's reply text for the finished transfer.
-                MsgBox("Download Complete, status " & response.StatusDescription)
-            End If
-
-            reader.Close()
-            response.Close()
+                If blnDialog Then
+                    ' StatusDescription is the server's reply text for the finished transfer.
+                    MsgBox("Download Complete, status " & response.StatusDescription)
+                End If
+            End Using
 
             pstrLog &= "Download success" & vbCrLf
             Return True
