@@ -190,7 +190,6 @@ Module modDACglobals
                 pcbo.Items.Add(mstrScanTypes.Split(",")(intlp))
             Next
             pcbo.SelectedIndex = 0
-            gblnOrderTypesChanged = False
 
             Return True
         Catch exc As Exception
