@@ -1,3 +1,5 @@
+Imports System.Runtime.InteropServices
+
 ''' <summary>
 ''' Win32 declarations and constants for WinINet FTP calls, plus a lookup that turns WinINet error
 ''' codes into readable text.
@@ -22,8 +24,7 @@ Module modFTPUploadV4
     ''' </summary>
     Public Const INTERNET_SERVICE_FTP As Integer = 1
     ''' <summary>
-    ''' &amp;H80000000 is an Integer with only the top bit set, so its value is -2147483648;
-    ''' widening it to Long keeps that negative sign.
+    ''' &amp;H80000000 is an Integer with only the top bit set, so its value is -2147483648.
     ''' </summary>
     Public Const INTERNET_FLAG_RELOAD As Integer = &H80000000
     Public Const INTERNET_FLAG_RESYNCHRONIZE As Integer = &H800
@@ -38,8 +39,8 @@ Module modFTPUploadV4
     ''' </summary>
     Public Structure FILETIME          'This structure is used with the WIN32_FIND_DATA to store info on files and retrieve data from sites
 
-        Dim dwLowDateTime As Long
-        Dim dwHighDateTime As Long
+        Dim dwLowDateTime As Integer
+        Dim dwHighDateTime As Integer
     End Structure
 
     ''' <summary>
@@ -48,53 +49,53 @@ Module modFTPUploadV4
     ''' </summary>
     Public Structure WIN32_FIND_DATA    'Stores and retrieves info on an FTP file and store the info on the local hard disk
 
-        Dim dwFileAttributes As Long
+        Dim dwFileAttributes As Integer
         Dim ftCreationTime As FILETIME
         Dim ftLastAccessTime As FILETIME
         Dim ftLastWriteTime As FILETIME
-        Dim nFileSizeHigh As Long
-        Dim nFileSizeLow As Long
-        Dim dwReserved0 As Long
-        Dim dwReserved1 As Long
-        Dim cFileName As String
-        Dim cAlternate As String
+        Dim nFileSizeHigh As Integer
+        Dim nFileSizeLow As Integer
+        Dim dwReserved0 As Integer
+        Dim dwReserved1 As Integer
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=MAX_PATH)> Dim cFileName As String
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=14)> Dim cAlternate As String
     End Structure
 
     'Common functions
-    Public Declare Function FtpFindFirstFile Lib "wininet.dll" Alias "FtpFindFirstFileA" (ByVal hFtpSession As Long, ByVal lpszSearchFile As String, ByVal lpFindFileData As WIN32_FIND_DATA, ByVal dwFlags As Long, ByVal dwContent As Long) As Long
+    Public Declare Function FtpFindFirstFile Lib "wininet.dll" Alias "FtpFindFirstFileA" (ByVal hFtpSession As Integer, ByVal lpszSearchFile As String, ByRef lpFindFileData As WIN32_FIND_DATA, ByVal dwFlags As Integer, ByVal dwContent As Integer) As Integer
     ''' <summary>
     ''' The "A" aliases in these declarations select the ANSI entry points, so every String argument
     ''' goes over as ANSI text.
     ''' </summary>
-    Public Declare Function InternetOpen Lib "wininet.dll" Alias "InternetOpenA" (ByVal sAgent As String, ByVal lAccessType As Long, ByVal sProxyName As String, ByVal sProxyBypass As String, ByVal lFlags As Long) As Long
-    Public Declare Function InternetCloseHandle Lib "wininet.dll" (ByVal hInet As Long) As Integer
+    Public Declare Function InternetOpen Lib "wininet.dll" Alias "InternetOpenA" (ByVal sAgent As String, ByVal lAccessType As Integer, ByVal sProxyName As String, ByVal sProxyBypass As String, ByVal lFlags As Integer) As Integer
+    Public Declare Function InternetCloseHandle Lib "wininet.dll" (ByVal hInet As Integer) As Integer
     ''' <summary>
     ''' Takes the session handle from InternetOpen; the returned connection handle is the
     ''' hFtpSession that the Ftp* calls below expect.
     ''' </summary>
-    Public Declare Function InternetConnect Lib "wininet.dll" Alias "InternetConnectA" (ByVal hInternetSession As Long, ByVal sServerName As String, ByVal nServerPort As Integer, ByVal sUserName As String, ByVal sPassWord As String, ByVal lService As Long, ByVal lFlags As Long, ByVal lContext As Long) As Long
-    Public Declare Function FtpRenameFile Lib "wininet.dll" Alias "FtpRenameFileA" (ByVal hFtpSession As Long, ByVal sExisitingName As String, ByVal sNewName As String) As Boolean
+    Public Declare Function InternetConnect Lib "wininet.dll" Alias "InternetConnectA" (ByVal hInternetSession As Integer, ByVal sServerName As String, ByVal nServerPort As Integer, ByVal sUserName As String, ByVal sPassWord As String, ByVal lService As Integer, ByVal lFlags As Integer, ByVal lContext As Integer) As Integer
+    Public Declare Function FtpRenameFile Lib "wininet.dll" Alias "FtpRenameFileA" (ByVal hFtpSession As Integer, ByVal sExisitingName As String, ByVal sNewName As String) As Boolean
     ''' <summary>
     ''' When fFailIfExists is True the call fails rather than overwrite an existing local file.
     ''' </summary>
-    Public Declare Function FtpGetFile Lib "wininet.dll" Alias "FtpGetFileA" (ByVal hFtpSession As Long, ByVal lpszRemoteFile As String, _
+    Public Declare Function FtpGetFile Lib "wininet.dll" Alias "FtpGetFileA" (ByVal hFtpSession As Integer, ByVal lpszRemoteFile As String, _
         ByVal lpszNewFile As String, ByVal fFailIfExists As Boolean, _
-        ByVal dwFlagsAndAttributes As Long, ByVal dwFlags As Long, _
-        ByVal dwContext As Long) As Boolean
-    Public Declare Function FtpPutFile Lib "wininet.dll" Alias "FtpPutFileA" (ByVal hFtpSession As Long, ByVal lpszLocalFile As String, _
-        ByVal lpszRemoteFile As String, ByVal dwFlags As Long, _
-        ByVal dwContext As Long) As Boolean
-    Public Declare Function FtpCreateDirectory Lib "wininet.dll" Alias "FtpCreateDirectoryA" (ByVal hFtpSession As Long, _
+        ByVal dwFlagsAndAttributes As Integer, ByVal dwFlags As Integer, _
+        ByVal dwContext As Integer) As Boolean
+    Public Declare Function FtpPutFile Lib "wininet.dll" Alias "FtpPutFileA" (ByVal hFtpSession As Integer, ByVal lpszLocalFile As String, _
+        ByVal lpszRemoteFile As String, ByVal dwFlags As Integer, _
+        ByVal dwContext As Integer) As Boolean
+    Public Declare Function FtpCreateDirectory Lib "wininet.dll" Alias "FtpCreateDirectoryA" (ByVal hFtpSession As Integer, _
         ByVal lpszDirectory As String) As Boolean
-    Public Declare Function FtpDeleteFile Lib "wininet.dll" Alias "FtpDeleteFileA" (ByVal hFtpSession As Long, ByVal lpszFileName As String) As Boolean
-    Public Declare Function FtpSetCurrentDirectory Lib "wininet.dll" Alias "FtpSetCurrentDirectoryA" (ByVal hFtpSession As Long, ByVal lpszDirectory As String) As Boolean
+    Public Declare Function FtpDeleteFile Lib "wininet.dll" Alias "FtpDeleteFileA" (ByVal hFtpSession As Integer, ByVal lpszFileName As String) As Boolean
+    Public Declare Function FtpSetCurrentDirectory Lib "wininet.dll" Alias "FtpSetCurrentDirectoryA" (ByVal hFtpSession As Integer, ByVal lpszDirectory As String) As Boolean
 
     'Resolves error codes from the API library
-    Public Declare Function FormatMessage& Lib "kernel32" Alias _
-    "FormatMessageA" (ByVal dwFlags As Long, ByVal lpSource As Long, _
-    ByVal dwMessageId As Long, ByVal dwLanguageId As Long, _
-    ByVal lpBuffer As String, ByVal nSize As Long, _
-    ByVal Arguments As Long)
+    Public Declare Function FormatMessage% Lib "kernel32" Alias _
+    "FormatMessageA" (ByVal dwFlags As Integer, ByVal lpSource As Integer, _
+    ByVal dwMessageId As Integer, ByVal dwLanguageId As Integer, _
+    ByVal lpBuffer As String, ByVal nSize As Integer, _
+    ByVal Arguments As Integer)
 
     ''' <summary>
     ''' Returns fixed text for known WinINet codes. Any other code, including gaps in the range such
