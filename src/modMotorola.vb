@@ -8,7 +8,7 @@ Module modMotorola
     ''' </summary>
     Public Function getBarcodes() As clsCALRODORBarCodes
         Dim objBarCodes As New clsCALRODORBarCodes
-        Dim strmLoad As System.IO.StreamReader
+        Dim strmLoad As System.IO.StreamReader = Nothing
         Dim strlines() As String
 
         Try
@@ -61,6 +61,8 @@ Module modMotorola
             ' Any failure, including a missing file, returns the list collected so far, which may
             ' be empty.
             getBarcodes = objBarCodes
+        Finally
+            If strmLoad IsNot Nothing Then strmLoad.Close()
         End Try
 
     End Function
