@@ -230,8 +230,8 @@ EndOfExercise:
 #Region "Read barcodes"
 
     ''' <summary>
-    ''' theResult is 0 when records were read, 1 when Init failed, and 2 when the device has no
-    ''' data. Any failure returns the collection as filled so far.
+    ''' theResult is 0 when records were read, 1 when Init failed, 2 when the device has no
+    ''' data, and -1 when reading the records failed. Any failure returns the collection as filled so far.
     ''' </summary>
     Public Function getBarcodes(commPort As Integer, ByRef theResult As Long) As clsCALRODORBarCodes
         Dim lret As Long
@@ -277,6 +277,9 @@ EndOfExercise:
             If lcount > 0 Then
                 For index = 0 To lcount - 1
                     lret = csp2.GetPacket(pPacket, CInt(index))
+                    If lret < 0 Then
+                        Throw New Exception("Could not read packet " & index.ToString & " (" & lret.ToString & ")")
+                    End If
                     barcode = New clsCALRODORBarCode
                     barcode.barCodeSymbology = pPacket.iId
                     barcode.readableSymbology = pPacket.strId
@@ -292,6 +295,7 @@ EndOfExercise:
             Return barcodes
         Catch ex As Exception
             strMessage = ex.Message
+            If theResult = 0 Then theResult = -1
             Return barcodes
         End Try
     End Function
