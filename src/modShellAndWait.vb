@@ -69,6 +69,7 @@ Module modShellAndWait
         tShellAndWait.lMilliseconds = lMilliseconds
 
         Dim byRetVal As Boolean
+        Dim tOutput As System.Threading.Tasks.Task(Of String) = Nothing
 
         ' ------------------------------------------------
         ' Set the Shell running status to True
@@ -104,6 +105,7 @@ Module modShellAndWait
 
                 ' Run the program
                 .Start()
+                tOutput = .StandardOutput.ReadToEndAsync()
 
             End With
 
@@ -133,15 +135,16 @@ Module modShellAndWait
         ' ------------------------------------------------
         ' Process is completed save result, clean up and return
         With tShellAndWait.tProcess
-            ' Output is read only after the wait ends. If it contains "UNABLE TO FIND FILE", the
-            ' result is False and no timing line is written.
-            Dim strX As String = .pProcess.StandardOutput.ReadToEnd
-            If strX.ToUpper.IndexOf("UNABLE TO FIND FILE") > 0 Then
+            ' Output is read while the command runs and collected after the wait ends. If it
+            ' contains "UNABLE TO FIND FILE", the result is False and no timing line is written.
+            Dim strX As String = tOutput.Result
+            If strX.ToUpper.IndexOf("UNABLE TO FIND FILE") >= 0 Then
                 If Left(tShellAndWait.sArguments, 2) = "/c" Then
                     WriteLogFile(tShellAndWait, strX)
                 Else
                     MsgBox(strX)
                 End If
+                tShellAndWait.bShellAndWaitRunning = False
                 Return False
             End If
         End With
@@ -156,14 +159,16 @@ Module modShellAndWait
 
     ''' <summary>
     ''' Acts only while a command is running and returns True only then. CloseMainWindow asks the
-    ''' process to close rather than ending it. On an error, sCommand is replaced by the error text
+    ''' process to close; a process without a main window is ended. On an error, sCommand is replaced by the error text
     ''' so the log line records it.
     ''' </summary>
     Public Function ShellAndWaitTerminate(ByRef tShellAndWait As udtShellAndWait) As Boolean
 
         Try
             If tShellAndWait.bShellAndWaitRunning Then
-                tShellAndWait.tProcess.pProcess.CloseMainWindow()
+                If Not tShellAndWait.tProcess.pProcess.CloseMainWindow() Then
+                    tShellAndWait.tProcess.pProcess.Kill()
+                End If
 
                 tShellAndWait.bTerminated = True
                 tShellAndWait.dTerminated = Now()
