@@ -41,7 +41,7 @@ Module modTextFile
     ''' already added are kept and the result is still True.
     ''' </summary>
     Private Function InternalLoadFromFile(pstrPathFile As String, ByRef pbarcodes As clsCALRODORBarCodes) As Boolean
-        Dim objRead As IO.StreamReader
+        Dim objRead As IO.StreamReader = Nothing
         Dim strLine As String = ""
         Dim strWord As String = ""
         Dim strWord2 As String = ""
@@ -90,6 +90,8 @@ Module modTextFile
         Catch ex As Exception
             mstrError = "InternalLoadFromFile-" & ex.Message
             Return False
+        Finally
+            If objRead IsNot Nothing Then objRead.Close()
         End Try
     End Function
 
@@ -120,7 +122,7 @@ Module modTextFile
     ''' A line without a comma ends reading, and the records already added are kept.
     ''' </summary>
     Private Function InternalLoadFromCSVFile(pstrPathFile As String, ByRef pbarcodes As clsCALRODORBarCodes) As Boolean
-        Dim objRead As IO.StreamReader
+        Dim objRead As IO.StreamReader = Nothing
         Dim strLine As String = ""
         Dim strWord As String = ""
         Dim strWord2 As String = ""
@@ -157,6 +159,8 @@ Module modTextFile
         Catch ex As Exception
             mstrError = "InternalLoadFromCSVFile-" & ex.Message
             Return False
+        Finally
+            If objRead IsNot Nothing Then objRead.Close()
         End Try
     End Function
 
