@@ -37,11 +37,12 @@ Public Class DiaDEWScanner
     Private Sub DiaDEWScanner_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             strMessage("")
-            ' Neither branch sets e.Cancel, so the form always closes. Cancel here only resets the
-            ' buttons.
+            ' The close is cancelled only when the save does not complete. Cancel here only resets
+            ' the buttons.
             If mblnChanged Then
                 If MsgBox("Changes haven't been saved", MsgBoxStyle.OkCancel, "Save Changes?") = MsgBoxResult.Ok Then
                     PerformSave()
+                    If mblnChanged Then e.Cancel = True
                 Else
                     PerformCancel()
                 End If
@@ -221,7 +222,7 @@ Public Class DiaDEWScanner
             lbxCommMessages.Items.Add(TestGetTime())
             lbxCommMessages.Items.Add(TestSetTime())
             mclsBarCodes = modOpticon.getBarcodes(CInt(mlngCommPort), lngStatus)
-            ' Only 1 and 2 are treated as failures. Any other status is taken as success and the
+            ' Only 1, 2 and -1 are treated as failures. Any other status is taken as success and the
             ' barcode list is read.
             Select Case lngStatus
                 Case 1
@@ -230,6 +231,9 @@ Public Class DiaDEWScanner
                 Case 2
                     Beep()
                     strMessage("No data was found on the device at comm port " & mlngCommPort)
+                Case -1
+                    Beep()
+                    strMessage("Could not read the data on the device at comm port " & mlngCommPort)
                 Case Else
                     ' The loop treats barCodes as 1-based, reading Item(1) through Item(Count). An
                     ' empty collection adds nothing, yet still reports success.
