@@ -16,9 +16,9 @@ Partial Public Class clsCALRODORExpressSettings
         mstrMessage = ""
         mstrError = ""
         Dim strHostURI As String = "ftp://" & strHostFTPSite & "/" & strHostCALRODORFolder & "/"
-        ' A non-blank port is inserted as site, colon, port before the folder. This line runs
+        ' A non-blank port other than "0" is inserted as site, colon, port before the folder. This line runs
         ' outside the Try, so mstrHostFTPPort must not be Nothing.
-        If mstrHostFTPPort.Trim.Length > 0 Then strHostURI = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim & "/" & strHostCALRODORFolder & "/"
+        If mstrHostFTPPort.Trim.Length > 0 AndAlso mstrHostFTPPort.Trim <> "0" Then strHostURI = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim & "/" & strHostCALRODORFolder & "/"
         Dim strPathFile As String = strTestPathFile
         Dim strFileName As String = strTestFile
         Dim blnReturn As Boolean
@@ -32,7 +32,7 @@ Partial Public Class clsCALRODORExpressSettings
             End If
             ' also send a copy to DACEXP Devices folder for update routine
             strHostURI = "ftp://" & strHostFTPSite & "/" & strHostCALRODORFolderDevices & "/"
-            If mstrHostFTPPort.Trim.Length > 0 Then strHostURI = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim & "/" & strHostCALRODORFolderDevices & "/"
+            If mstrHostFTPPort.Trim.Length > 0 AndAlso mstrHostFTPPort.Trim <> "0" Then strHostURI = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim & "/" & strHostCALRODORFolderDevices & "/"
             If Not UploadViaFTP(strHostURI, strPathFile, strFileName, mstrError, False) Then
                 Throw New Exception(mstrError)
             Else
@@ -41,7 +41,7 @@ Partial Public Class clsCALRODORExpressSettings
             End If
             ' also send a copy to In folder as test
             strHostURI = "ftp://" & strHostFTPSite & "/" & strHostCALRODORFolderIn & "/"
-            If mstrHostFTPPort.Trim.Length > 0 Then strHostURI = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim & "/" & strHostCALRODORFolderIn & "/"
+            If mstrHostFTPPort.Trim.Length > 0 AndAlso mstrHostFTPPort.Trim <> "0" Then strHostURI = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim & "/" & strHostCALRODORFolderIn & "/"
             If Not UploadViaFTP(strHostURI, strPathFile, strFileName, mstrError, False) Then
                 Throw New Exception(mstrError)
             Else
@@ -50,7 +50,7 @@ Partial Public Class clsCALRODORExpressSettings
             End If
             ' also send a copy to OUT folder as test
             strHostURI = "ftp://" & strHostFTPSite & "/" & strHostCALRODORFolderOut & "/"
-            If mstrHostFTPPort.Trim.Length > 0 Then strHostURI = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim & "/" & strHostCALRODORFolderOut & "/"
+            If mstrHostFTPPort.Trim.Length > 0 AndAlso mstrHostFTPPort.Trim <> "0" Then strHostURI = "ftp://" & strHostFTPSite & ":" & mstrHostFTPPort.Trim & "/" & strHostCALRODORFolderOut & "/"
             If Not UploadViaFTP(strHostURI, strPathFile, strFileName, mstrError, False) Then
                 Throw New Exception(mstrError)
             Else
