@@ -60,6 +60,13 @@ Public Class HistoryTests
         Assert.Equal({"H001234000002O00100004.ORD"}, OrderTests.OrderFiles())
         Assert.Equal(File.ReadAllText(Path.Combine(Root, "SavedOrders", strSent)), OrderTests.OrderText("H001234000002O00100004.ORD"))
         Assert.Equal(2, objSettings.intLastOrderNumber)
+        ' An order number equal to the customer number: only the order number changes.
+        File.Delete(Path.Combine(Root, "OrdersToExport", "H001234000002O00100004.ORD"))
+        File.Delete(Path.Combine(Root, "SavedOrders", strSent))
+        objSettings.intLastOrderNumber = 1233
+        SentOrder("123", "4")
+        History(Sub(h) h.btnCopy.PerformClick())
+        Assert.Equal({"H001234001235O00100004.ORD"}, OrderTests.OrderFiles())
     End Sub
 
     <Fact>

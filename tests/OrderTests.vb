@@ -209,6 +209,13 @@ Public Class OrderTests
                              l.txtQty.Text = "7"
                              l.btnSave.PerformClick()
                          End Sub))
+                     ' A cancelled edit leaves the line as it was.
+                     Run(Sub() LineMenu(f, "000456", f.EditToolStripMenuItem), OnSafe(Of DiaDEWOrderLine)(
+                         Sub(l)
+                             l.txtQty.Text = "9"
+                             l.ValidateChildren()
+                             l.btnCancel.PerformClick()
+                         End Sub))
                      f.btnSave.PerformClick()
                  End Sub).Close()
         Assert.Equal("4", strShown)
@@ -289,6 +296,12 @@ Public Class OrderTests
     <Fact>
     Public Sub CustomerChoiceFollowsMode()
         Setup()
+        ' A blank line in the customer file is passed over.
+        File.WriteAllLines(Path.Combine(Root, "FilesToImport", "CUSTS.DAT"), {CustRecord("001234", "ACME FOODS", "DAYTON", "000042"), "", CustRecord("005555", "BETA MART", "AKRON", "000042"), CustRecord("007777", "GAMMA SHOP", "CANTON", "000007")})
+        Dim objRep As New clsCALRODORCustomers, objCorp As New clsCALRODORCustomers
+        objSettings.strCorpCustNos = "001234,007777"
+        Assert.True(objRep.getObjectsForSlsmn(objSettings.strCustomerPathFile, "000042") And objCorp.getObjectsForCorporateCustomer(objSettings.strCustomerPathFile, "001234"))
+        Assert.Equal({2L, 2L}, {objRep.Count, objCorp.Count})
         ' Sales rep 000042: his customers, the order closed until one is picked.
         objSettings.intModeIndex = 0
         objSettings.strSlsmnNo = "000042"

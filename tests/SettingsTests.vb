@@ -209,15 +209,22 @@ Public Class SettingsTests
                                              m.chkAllowPriceChg.Checked = True
                                              m.chkUnit2.Checked = True
                                              m.btnSave.PerformClick()
+                                             ' A cancelled edit is not kept.
+                                             m.btnEdit.PerformClick()
+                                             m.txtCustNo.Text = "009999"
+                                             m.btnCancel.PerformClick()
                                              m.btnCancel.PerformClick()
                                          End Sub),
             SuperAdmin(), OnMessage("No"))
         Assert.Equal(1, Messages.Count)
         Assert.StartsWith("Download Customer File?", Messages(0))
 
+        ' Blank, as stored.
+        Assert.Equal("000000", objSettings.strCustNo)
         Restart()
         Assert.Equal(0, objSettings.intModeIndex)
         Assert.Equal("SR0042", objSettings.strSlsmnNo)
+        Assert.Equal("000000", objSettings.strCustNo)
         Assert.True(objSettings.blnAllowCR And objSettings.blnAllowPrebooks And objSettings.blnAllowPriceChg And objSettings.blnAllowUnit2)
         Assert.False(objSettings.blnAllowLabels Or objSettings.blnAllowUnit1)
         Dim cboTypes As New ComboBox ' as the order screen fills its order types

@@ -163,6 +163,8 @@ Public Class TelxonTests
         Assert.Equal(0, tcgetattr(mintSlave, termios))
         Assert.Equal(&HD, BitConverter.ToInt32(termios, 8) And &H100F)
         Assert.DoesNotContain(lstItems, Function(s) s.StartsWith("Connect error"))
-        Assert.Contains(lstItems, Function(s) s.StartsWith("Disconnected from "))
+        ' The port typed into the box is the one named.
+        Assert.Contains("Connected to port COM3", lstItems)
+        Assert.Contains("Disconnected from COM3", lstItems)
     End Sub
 End Class

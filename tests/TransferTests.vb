@@ -50,13 +50,14 @@ Public Class TransferTests
     Public Sub HostTestDownload()
         Fresh()
         UseTestHost()
-        PutOnHost("DEVICES", "CUSTOMER.INI", "[H]" & vbCrLf)
+        PutOnHost("DEVICES", "CUSTOMER.INI", "[H]" & vbCrLf & vbCrLf)
         For Each intMethod As Integer In {5, 0}
             File.Delete(Path.Combine(Root, "FilesToImport", "CUSTOMER.INI"))
             objSettings.intDownloadMethodIndex = intMethod
             Run(Sub() Call New DiaDEWHost().ShowDialog(), Clicks(Of DiaDEWHost)(Sub(f) f.btnTestDL.PerformClick()))
             Assert.True(Messages.Count = 0, intMethod & String.Join(" | ", Messages))
             Assert.True(File.Exists(Path.Combine(Root, "FilesToImport", "CUSTOMER.INI")), "method " & intMethod)
+            Assert.Equal("[H]" & vbCrLf & vbCrLf, File.ReadAllText(Path.Combine(Root, "FilesToImport", "CUSTOMER.INI")))
         Next
     End Sub
 
@@ -72,7 +73,7 @@ Public Class TransferTests
         PutOnHost("DEVICES", "C001234A.INI", "[H]" & vbCrLf & "DistributorName^Test Distributor" & vbCrLf)
         Dim intFailed As Integer
         Run(Sub() Call New DiaDEWSettings().ShowDialog(), Clicks(Of DiaDEWSettings)(Sub(f)
-                                                                                      f.txtFTPSite.Text = "127.0.0.01"
+                                                                                      f.txtFTPSite.Text = "127.0.0.1"
                                                                                       f.txtCustNo.Text = "001234"
                                                                                       f.btnTest.PerformClick()
                                                                                       f.btnActivate.PerformClick()
