@@ -145,7 +145,7 @@ Public Class SettingsTests
         Assert.Equal("/Other", objSettings.strHostCALRODORFolder)
     End Sub
 
-    ''' <summary>Issue 3: INI Add (super admin only) writes the device INI inside the data root.</summary>
+    ''' <summary>INI Add (super admin only) writes the device INI inside the data root.</summary>
     <Fact>
     Public Sub IniAddWritesTheDeviceIniInTheDataRoot()
         Fresh()
@@ -285,7 +285,7 @@ Public Class SettingsTests
         Assert.Empty(Messages)
     End Sub
 
-    ''' <summary>Issue 8: the main window opens the Initial Settings again only after the access code.</summary>
+    ''' <summary>The main window opens the Initial Settings again only after the access code.</summary>
     <Fact>
     Public Sub InitialSettingsFromMainOnlyBehindTheAccessCode()
         Fresh()
