@@ -131,13 +131,13 @@ Public Class DiaDEWScanner
         '          the Comm port numbers assigned.
 
         Try
-            Dim strVFPfileName As String
+            Dim strDeviceManagerPath As String
 
             ' Fixed system path. If the file is absent, nothing happens and nothing is logged.
-            strVFPfileName = "C:\Windows\System32\devmgmt.msc"
-            If File.Exists(strVFPfileName) Then
+            strDeviceManagerPath = "C:\Windows\System32\devmgmt.msc"
+            If File.Exists(strDeviceManagerPath) Then
                 Dim process As System.Diagnostics.Process
-                process = System.Diagnostics.Process.Start(strVFPfileName)
+                process = System.Diagnostics.Process.Start(strDeviceManagerPath)
             End If
         Catch excep As Exception
             Me.Cursor = Cursors.Arrow

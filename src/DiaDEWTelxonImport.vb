@@ -112,7 +112,7 @@ Public Class DiaDEWTelxonImport
     Private Sub timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
         Try
-            Dim pltrPortMessage As String = ""
+            Dim strPortMessage As String = ""
             Dim pintLen As Integer
 
             'read the scanner output
@@ -120,8 +120,8 @@ Public Class DiaDEWTelxonImport
             pintLen = mstrTelxonData.Trim.Length
 
             'process code 
-            If mclsTelxon.isClosed(pltrPortMessage) Then
-                lbxCommMessages.Items.Add(pltrPortMessage)
+            If mclsTelxon.isClosed(strPortMessage) Then
+                lbxCommMessages.Items.Add(strPortMessage)
                 Timer1.Enabled = False
                 ' Received data is parsed only once the port reports closed. The timer is stopped
                 ' first, so the same buffer is not parsed twice.

@@ -3,13 +3,13 @@ Partial Public Class clsCALRODORExpressSettings
 
 
     Public Function LoadHostConnectSettings() As Boolean
-        Dim strHomeBaseBranch As String
+        Dim strValue As String
         Dim strRCVINIPath As String
         Dim strRCVINIFile As String
         '
         Try
             '
-            strHomeBaseBranch = ""
+            strValue = ""
             strRCVINIPath = Me.strRCVINIPathFile
             strRCVINIFile = Me.strRCVINIFilename
             ' Cleared so that an earlier message does not survive a load that skips the INI step.
@@ -25,99 +25,99 @@ Partial Public Class clsCALRODORExpressSettings
             End If
             '
             '============  Extras
-            If Not LoadRegistryValue("NewVersion", strHomeBaseBranch, mblnNewVersion, mstrError) Then Throw New Exception(mstrError)
+            If Not LoadRegistryValue("NewVersion", strValue, mblnNewVersion, mstrError) Then Throw New Exception(mstrError)
             ' The same string holds each key in turn, and a field is replaced only when that
             ' string is non-empty, so a blank registry value never clears a setting.
-            If strHomeBaseBranch <> "" Then mblnNewVersion = ConvertBoolean(strHomeBaseBranch)
+            If strValue <> "" Then mblnNewVersion = ConvertBoolean(strValue)
             '
-            If Not LoadRegistryValue("WriteToLog", strHomeBaseBranch, mblnWriteToLog, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mblnWriteToLog = ConvertBoolean(strHomeBaseBranch)
+            If Not LoadRegistryValue("WriteToLog", strValue, mblnWriteToLog, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mblnWriteToLog = ConvertBoolean(strValue)
             '
-            If Not LoadRegistryValue("TestCnnOnStart", strHomeBaseBranch, mblnTestCnnOnStart, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mblnTestCnnOnStart = ConvertBoolean(strHomeBaseBranch)
+            If Not LoadRegistryValue("TestCnnOnStart", strValue, mblnTestCnnOnStart, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mblnTestCnnOnStart = ConvertBoolean(strValue)
             '
             '============
             '
-            If Not LoadRegistryValue("HostFTPSite", strHomeBaseBranch, mstrHostFTPSite, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrHostFTPSite = strHomeBaseBranch
+            If Not LoadRegistryValue("HostFTPSite", strValue, mstrHostFTPSite, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrHostFTPSite = strValue
             '
-            If Not LoadRegistryValue("HostFTPPort", strHomeBaseBranch, mstrHostFTPPort, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrHostFTPPort = strHomeBaseBranch
+            If Not LoadRegistryValue("HostFTPPort", strValue, mstrHostFTPPort, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrHostFTPPort = strValue
             '
-            If Not LoadRegistryValue("HostCnnTimeout", strHomeBaseBranch, mstrHostCnnTimeout, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrHostCnnTimeout = strHomeBaseBranch
+            If Not LoadRegistryValue("HostCnnTimeout", strValue, mstrHostCnnTimeout, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrHostCnnTimeout = strValue
             '
-            If Not LoadRegistryValue("HostCALRODORFolder", strHomeBaseBranch, mstrHostCALRODORFolder, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrHostCALRODORFolder = strHomeBaseBranch
+            If Not LoadRegistryValue("HostCALRODORFolder", strValue, mstrHostCALRODORFolder, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrHostCALRODORFolder = strValue
             '
-            If Not LoadRegistryValue("HostUsername", strHomeBaseBranch, mstrHostUsername, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrHostUsername = strHomeBaseBranch
+            If Not LoadRegistryValue("HostUsername", strValue, mstrHostUsername, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrHostUsername = strValue
             '
-            If Not LoadRegistryValue("HostPassword", strHomeBaseBranch, mstrHostPassword, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrHostPassword = strHomeBaseBranch
+            If Not LoadRegistryValue("HostPassword", strValue, mstrHostPassword, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrHostPassword = strValue
             '
-            If Not LoadRegistryValue("HostUsePassive", strHomeBaseBranch, mblnHostUsePassive, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mblnHostUsePassive = ConvertBoolean(strHomeBaseBranch)
+            If Not LoadRegistryValue("HostUsePassive", strValue, mblnHostUsePassive, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mblnHostUsePassive = ConvertBoolean(strValue)
             '
-            If Not LoadRegistryValue("HostUseBinary", strHomeBaseBranch, mblnHostUseBinary, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mblnHostUseBinary = ConvertBoolean(strHomeBaseBranch)
+            If Not LoadRegistryValue("HostUseBinary", strValue, mblnHostUseBinary, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mblnHostUseBinary = ConvertBoolean(strValue)
             '
-            If Not LoadRegistryValue("HostKeepAlive", strHomeBaseBranch, mblnHostKeepAlive, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mblnHostKeepAlive = ConvertBoolean(strHomeBaseBranch)
+            If Not LoadRegistryValue("HostKeepAlive", strValue, mblnHostKeepAlive, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mblnHostKeepAlive = ConvertBoolean(strValue)
             '
-            If Not LoadRegistryValue("HostEnableSSL", strHomeBaseBranch, mblnHostEnableSSL, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mblnHostEnableSSL = ConvertBoolean(strHomeBaseBranch)
+            If Not LoadRegistryValue("HostEnableSSL", strValue, mblnHostEnableSSL, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mblnHostEnableSSL = ConvertBoolean(strValue)
             '
-            If Not LoadRegistryValue("DownloadMethodIndex", strHomeBaseBranch, mintDownloadMethodIndex, mstrError) Then Throw New Exception(mstrError)
+            If Not LoadRegistryValue("DownloadMethodIndex", strValue, mintDownloadMethodIndex, mstrError) Then Throw New Exception(mstrError)
             ' CInt throws on text like "abc". The Catch then returns False, and every setting
             ' after this line keeps its previous value.
-            If strHomeBaseBranch <> "" Then mintDownloadMethodIndex = CInt(strHomeBaseBranch)
+            If strValue <> "" Then mintDownloadMethodIndex = CInt(strValue)
             '
-            If Not LoadRegistryValue("UploadMethodIndex", strHomeBaseBranch, mintUploadMethodIndex, mstrError) Then Throw New Exception(mstrError)
+            If Not LoadRegistryValue("UploadMethodIndex", strValue, mintUploadMethodIndex, mstrError) Then Throw New Exception(mstrError)
             ' Same rule as the download index: "3" becomes 3, and non-numeric text aborts the rest
             ' of the load.
-            If strHomeBaseBranch <> "" Then mintUploadMethodIndex = CInt(strHomeBaseBranch)
+            If strValue <> "" Then mintUploadMethodIndex = CInt(strValue)
             '
             '============
             '
-            If Not LoadRegistryValue("AppName", strHomeBaseBranch, mstrAppName, mstrError) Then Throw New Exception(mstrError)
+            If Not LoadRegistryValue("AppName", strValue, mstrAppName, mstrError) Then Throw New Exception(mstrError)
             ' An empty AppName falls back to "CALRODOR Express". gstrAppName takes the name either way.
-            If strHomeBaseBranch <> "" Then
-                mstrAppName = strHomeBaseBranch
+            If strValue <> "" Then
+                mstrAppName = strValue
             Else
                 mstrAppName = "CALRODOR Express"
             End If
             gstrAppName = mstrAppName
             '
-            If Not LoadRegistryValue("LocalImportPath", strHomeBaseBranch, mstrLocalImportPath, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrLocalImportPath = strHomeBaseBranch
+            If Not LoadRegistryValue("LocalImportPath", strValue, mstrLocalImportPath, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrLocalImportPath = strValue
             '
-            If Not LoadRegistryValue("LocalExportPath", strHomeBaseBranch, mstrLocalExportPath, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrLocalExportPath = strHomeBaseBranch
+            If Not LoadRegistryValue("LocalExportPath", strValue, mstrLocalExportPath, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrLocalExportPath = strValue
             '
-            If Not LoadRegistryValue("LocalSavePath", strHomeBaseBranch, mstrLocalSavePath, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrLocalSavePath = strHomeBaseBranch
+            If Not LoadRegistryValue("LocalSavePath", strValue, mstrLocalSavePath, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrLocalSavePath = strValue
             '
-            If Not LoadRegistryValue("ImportItemFile", strHomeBaseBranch, mstrImportItemFile, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrImportItemFile = strHomeBaseBranch
+            If Not LoadRegistryValue("ImportItemFile", strValue, mstrImportItemFile, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrImportItemFile = strValue
             '
-            If Not LoadRegistryValue("ImportItemFileExt", strHomeBaseBranch, mstrImportItemFileExt, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrImportItemFileExt = strHomeBaseBranch
+            If Not LoadRegistryValue("ImportItemFileExt", strValue, mstrImportItemFileExt, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrImportItemFileExt = strValue
             '
-            If Not LoadRegistryValue("ImportCustFile", strHomeBaseBranch, mstrImportCustFile, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrImportCustFile = strHomeBaseBranch
+            If Not LoadRegistryValue("ImportCustFile", strValue, mstrImportCustFile, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrImportCustFile = strValue
             '
-            If Not LoadRegistryValue("ImportCustFileExt", strHomeBaseBranch, mstrImportCustFileExt, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrImportCustFileExt = strHomeBaseBranch
+            If Not LoadRegistryValue("ImportCustFileExt", strValue, mstrImportCustFileExt, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrImportCustFileExt = strValue
             '
-            If Not LoadRegistryValue("ImportUPCFile", strHomeBaseBranch, mstrImportUPCFile, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrImportUPCFile = strHomeBaseBranch
+            If Not LoadRegistryValue("ImportUPCFile", strValue, mstrImportUPCFile, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrImportUPCFile = strValue
             '
-            If Not LoadRegistryValue("ImportUPCFileExt", strHomeBaseBranch, mstrImportUPCFileExt, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrImportUPCFileExt = strHomeBaseBranch
+            If Not LoadRegistryValue("ImportUPCFileExt", strValue, mstrImportUPCFileExt, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrImportUPCFileExt = strValue
             '
-            If Not LoadRegistryValue("DistributorName", strHomeBaseBranch, mstrDistributorName, mstrError) Then Throw New Exception(mstrError)
-            If strHomeBaseBranch <> "" Then mstrDistributorName = strHomeBaseBranch
+            If Not LoadRegistryValue("DistributorName", strValue, mstrDistributorName, mstrError) Then Throw New Exception(mstrError)
+            If strValue <> "" Then mstrDistributorName = strValue
             '
             mstrMessage = "Settings loaded."
             '

@@ -762,15 +762,15 @@ Partial Public Class clsCALRODORExpressSettings
             Dim di As New IO.DirectoryInfo(objSettings.strLocalExportPath)
             ' Only files named "X*.ORD" count as pending. After a run they are renamed with an "H"
             ' or "S" prefix, which keeps them out of the next run.
-            Dim diar1 As IO.FileInfo() = di.GetFiles("X*.ORD")
-            Dim dra As IO.FileInfo
+            Dim arrOrderFiles As IO.FileInfo() = di.GetFiles("X*.ORD")
+            Dim fiOrder As IO.FileInfo
 
-            For Each dra In diar1
+            For Each fiOrder In arrOrderFiles
 
                 intCounter += 1
 
                 'Append to same file 
-                strDestFileName = dra.Name
+                strDestFileName = fiOrder.Name
                 AddToSendLog("...Found: " & strDestFileName)
 
                 Dim objCALRODOROrder As New clsCALRODOROrder
@@ -782,9 +782,9 @@ Partial Public Class clsCALRODORExpressSettings
                     ' The first character is dropped and "H" is put in its place, for example
                     ' "X1234.ORD" becomes "H1234.ORD". These files are no longer matched by
                     ' "X*.ORD".
-                    strDestFileName = dra.Name.Substring(1, dra.Name.Length - 1)
+                    strDestFileName = fiOrder.Name.Substring(1, fiOrder.Name.Length - 1)
                     strDestFileName = "H" & strDestFileName
-                    dra.MoveTo(strLocalExportPath & "\" & strDestFileName)
+                    fiOrder.MoveTo(strLocalExportPath & "\" & strDestFileName)
 
                     AddToSendLog("...CAN'T SEND: " & strDestFileName)
                     Continue For
@@ -823,13 +823,13 @@ Partial Public Class clsCALRODORExpressSettings
             Try
                 ' The renames run only after a successful upload. Each "X" prefix becomes "S",
                 ' which keeps sent orders out of the next export.
-                For Each dra In diar1
+                For Each fiOrder In arrOrderFiles
 
                     'Run through da files
-                    If dra.Name.StartsWith("H") Then Continue For
-                    strDestFileName = dra.Name.Substring(1, dra.Name.Length - 1)
+                    If fiOrder.Name.StartsWith("H") Then Continue For
+                    strDestFileName = fiOrder.Name.Substring(1, fiOrder.Name.Length - 1)
                     strDestFileName = "S" & strDestFileName
-                    dra.MoveTo(strLocalExportPath & "\" & strDestFileName)
+                    fiOrder.MoveTo(strLocalExportPath & "\" & strDestFileName)
                     AddToSendLog("...saved file: " & strLocalExportPath & "\" & strDestFileName)
                 Next
             Catch ex As Exception

@@ -72,11 +72,11 @@ Partial Public Class clsCALRODORExpressSettings
                 Dim dir As New DirectoryInfo(modDACglobals.objSettings.strLocalExportPath)
 
                 Dim dirs() As FileInfo = dir.GetFiles("S*.ORD")
-                Dim dirs2() As FileInfo = dir.GetFiles("S*.ORD")
+                Dim arrSentFiles() As FileInfo = dir.GetFiles("S*.ORD")
 
-                For Each dirx As FileInfo In dirs2
+                For Each fiSent As FileInfo In arrSentFiles
                     ' use custom path from calrodor root
-                    strTransferFile = strLocalSavePath & "\" & dirx.Name
+                    strTransferFile = strLocalSavePath & "\" & fiSent.Name
                     ' FileInfo.MoveTo in .NET Framework 4.5 throws when the destination exists, so
                     ' any earlier copy is removed first.
                     If File.Exists(strTransferFile) = True Then
@@ -84,18 +84,18 @@ Partial Public Class clsCALRODORExpressSettings
                         File.Delete(strTransferFile)
                     End If
                     ' check if this is an Auto Label order
-                    If dirx.Name.Substring(13, 1) = "A" Then
+                    If fiSent.Name.Substring(13, 1) = "A" Then
                         Dim strDestination As String = ""
                         ' use custom path
-                        strDestination = strLabelAutoBatchesPath & "\" & dirx.Name
+                        strDestination = strLabelAutoBatchesPath & "\" & fiSent.Name
                         ' CopyTo is called without overwrite, so an existing batch file throws.
                         ' The catch then leaves this file and all later ones in the export folder.
-                        dirx.CopyTo(strDestination)
+                        fiSent.CopyTo(strDestination)
                         Me.AddToSendLog("...auto label batch: " & strDestination, False)
                     End If
-                    ' The move comes after the copy, because dirx points to the new location once
+                    ' The move comes after the copy, because fiSent points to the new location once
                     ' it has moved.
-                    dirx.MoveTo(strTransferFile)
+                    fiSent.MoveTo(strTransferFile)
                     Me.AddToSendLog("...moved: " & strTransferFile, False)
                 Next
             Catch ex As Exception

@@ -282,32 +282,32 @@ Public Class clsTelxon
     Public Sub ReadBarCode(ByRef pstrMessage As String)
         Try
 
-            Dim esp As String = ""
+            Dim strReceived As String = ""
 
 
             If mobjserialport.IsOpen Then
 
                 Do
-                    esp = mobjserialport.ReadExisting()
+                    strReceived = mobjserialport.ReadExisting()
 
-                    If esp <> "" Then
-                        If esp.IndexOf("#") >= 0 Then
+                    If strReceived <> "" Then
+                        If strReceived.IndexOf("#") >= 0 Then
                             mblnDataTransmitted = True
                         End If
                         ' A chunk containing "!" is always kept and closes the port. The next
                         ' ReadExisting then throws on the closed port, and the empty Catch
                         ' ends the loop.
-                        If esp.IndexOf("!") >= 0 Then
-                            pstrMessage += esp
+                        If strReceived.IndexOf("!") >= 0 Then
+                            pstrMessage += strReceived
                             CloseCom(pstrMessage)
                         Else
                             If mblnDataTransmitted Then
-                                pstrMessage += esp
+                                pstrMessage += strReceived
                             End If
                         End If
                     End If
 
-                Loop Until esp = ""
+                Loop Until strReceived = ""
 
             End If
 

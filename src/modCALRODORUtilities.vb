@@ -442,16 +442,16 @@ Module modCALRODORUtilities
             If System.IO.File.Exists(pstrPathFile) Then
                 Dim fi As FileInfo
                 fi = New System.IO.FileInfo(pstrPathFile)
-                Dim filename As String = ""
+                Dim strFileDetails As String = ""
 
-                filename = "Download File: " & vbTab & fi.Name & vbCrLf
-                filename &= "      Created: " & vbTab & fi.CreationTime & vbCrLf
-                filename &= "  Last Access: " & vbTab & fi.LastAccessTime & vbCrLf
-                filename &= "   Last Write: " & vbTab & fi.LastWriteTime & vbCrLf
-                filename &= "         Size: " & vbTab & fi.Length & vbCrLf
+                strFileDetails = "Download File: " & vbTab & fi.Name & vbCrLf
+                strFileDetails &= "      Created: " & vbTab & fi.CreationTime & vbCrLf
+                strFileDetails &= "  Last Access: " & vbTab & fi.LastAccessTime & vbCrLf
+                strFileDetails &= "   Last Write: " & vbTab & fi.LastWriteTime & vbCrLf
+                strFileDetails &= "         Size: " & vbTab & fi.Length & vbCrLf
 
                 If blnDialog Then
-                    MsgBox(filename, vbOKOnly, "Download Success")
+                    MsgBox(strFileDetails, vbOKOnly, "Download Success")
                 End If
 
                 ' Builds the same detail block shown in the dialog, so the log matches what the

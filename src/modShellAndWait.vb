@@ -137,12 +137,12 @@ Module modShellAndWait
         With tShellAndWait.tProcess
             ' Output is read while the command runs and collected after the wait ends. If it
             ' contains "UNABLE TO FIND FILE", the result is False and no timing line is written.
-            Dim strX As String = tOutput.Result
-            If strX.ToUpper.IndexOf("UNABLE TO FIND FILE") >= 0 Then
+            Dim strOutput As String = tOutput.Result
+            If strOutput.ToUpper.IndexOf("UNABLE TO FIND FILE") >= 0 Then
                 If Left(tShellAndWait.sArguments, 2) = "/c" Then
-                    WriteLogFile(tShellAndWait, strX)
+                    WriteLogFile(tShellAndWait, strOutput)
                 Else
-                    MsgBox(strX)
+                    MsgBox(strOutput)
                 End If
                 tShellAndWait.bShellAndWaitRunning = False
                 Return False
