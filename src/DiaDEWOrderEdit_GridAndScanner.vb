@@ -97,7 +97,7 @@ Partial Public Class DiaDEWOrderEdit
         Try
             dgLines.DataSource = mobjSelItems.dtItems
             ' Sorts on column index 0, so reordering the table's columns changes the sort key.
-            dgLines.Sort(dgLines.Columns(0), System.ComponentModel.ListSortDirection.Descending)
+            dgLines.Sort(dgLines.Columns(enumLineColumns.inteLine), System.ComponentModel.ListSortDirection.Descending)
             dgLines.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
 
             ' Errors in column layout are swallowed. A missing column stops the remaining width
@@ -602,14 +602,14 @@ Partial Public Class DiaDEWOrderEdit
 
                 ' Cells 2 and 3 are read as item number and unit, so the grid must keep those
                 ' columns at these indexes. The row index refers to the displayed, sorted row.
-                mstrSelItemNo = CStr(dgLines.Rows(hitInfo.RowIndex).Cells(2).Value)
-                mstrSelUnit = CStr(dgLines.Rows(hitInfo.RowIndex).Cells(3).Value)
+                mstrSelItemNo = CStr(dgLines.Rows(hitInfo.RowIndex).Cells(enumLineColumns.inteItem).Value)
+                mstrSelUnit = CStr(dgLines.Rows(hitInfo.RowIndex).Cells(enumLineColumns.inteUnit).Value)
                 mintSelItemRow = hitInfo.RowIndex
                 mintSelItemCol = hitInfo.ColumnIndex
 
                 ' Both mouse buttons open the menu, but only over a cell in column 2 or later.
                 ' Clicks on columns 0 and 1 still change the selection.
-                If hitInfo.Type = DataGridViewHitTestType.Cell And hitInfo.ColumnIndex >= 2 Then
+                If hitInfo.Type = DataGridViewHitTestType.Cell And hitInfo.ColumnIndex >= enumLineColumns.inteItem Then
                     mnuLineGrid.Show(dgLines, New Point(e.X, e.Y))
                 End If
             End If

@@ -318,7 +318,7 @@ Partial Public Class clsCALRODORExpressSettings
             Dim lstrSection As String = ""
 
             lobjReader = File.OpenText(pstrPathFile)
-            Dim lintSection As Integer = 0
+            Dim lintSection As Integer = genuINIGroup.inteINIInvalid
             mstrSheets = ""
             mstrVersions = ""
 
@@ -330,37 +330,37 @@ Partial Public Class clsCALRODORExpressSettings
                     lstrSection = lstrLine.Substring(0, 2)
                     Select Case lstrSection
                         Case "[H"
-                            lintSection = 1
+                            lintSection = genuINIGroup.inteINIHost
                         Case "[C"
-                            lintSection = 2
+                            lintSection = genuINIGroup.inteINIDevice
                         Case "[M"
-                            lintSection = 3
+                            lintSection = genuINIGroup.inteINIMode
                         Case "[L"
-                            lintSection = 4
+                            lintSection = genuINIGroup.inteINILibrary
                         Case "[S"
-                            lintSection = 5
+                            lintSection = genuINIGroup.inteINISheet
                         Case "[V"
-                            lintSection = 6
+                            lintSection = genuINIGroup.inteINIVersion
                         Case "[R"
-                            lintSection = 7
+                            lintSection = genuINIGroup.inteINIReasons
                             mstrReasons = ""
                         Case Else
-                            If lintSection = 0 Then Continue While
+                            If lintSection = genuINIGroup.inteINIInvalid Then Continue While
 
                             Select Case lintSection
-                                Case 1
+                                Case genuINIGroup.inteINIHost
                                     ProcessHostINI(lstrLine)
-                                Case 2
+                                Case genuINIGroup.inteINIDevice
                                     ProcessDeviceINI(lstrLine)
-                                Case 3
+                                Case genuINIGroup.inteINIMode
                                     ProcessModeINI(lstrLine)
-                                Case 4
+                                Case genuINIGroup.inteINILibrary
                                     ProcessLibraryINI(lstrLine)
-                                Case 5
+                                Case genuINIGroup.inteINISheet
                                     ProcessSheetINI(lstrLine)
-                                Case 6
+                                Case genuINIGroup.inteINIVersion
                                     ProcessVersionINI(lstrLine)
-                                Case 7
+                                Case genuINIGroup.inteINIReasons
                                     ProcessReasonsINI(lstrLine)
                             End Select
                     End Select

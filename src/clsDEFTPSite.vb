@@ -1519,7 +1519,7 @@ Public Class clsDEFTPSite
                             Case "[V"
                                 intGroup = genuINIGroup.inteINIVersions
                             Case Else
-                                If intGroup = 0 Then
+                                If intGroup = genuINIGroup.inteINIInvalid Then
                                     'do nothing
                                 Else
                                     Dim intIndex As Integer = strLine.IndexOf("^")

@@ -160,8 +160,8 @@ Public Class clsDEItems
             ' with spaces and the item number left-padded with zeros, so with a six-wide item
             ' column "123" looks up "000123". Values longer than the width are not cut and never
             ' match.
-            strFind(0) = objSettings.strDefaultWarehouse.Trim.PadRight(Val(strIDTColumnLength(1)))
-            strFind(1) = pstrItemNum.PadLeft(Val(strIDTColumnLength(2)), "0")
+            strFind(0) = objSettings.strDefaultWarehouse.Trim.PadRight(Val(strIDTColumnLength(enumIDTColumns.inteColWhseCd)))
+            strFind(1) = pstrItemNum.PadLeft(Val(strIDTColumnLength(enumIDTColumns.inteColItem)), "0")
 
             If mdtItems Is Nothing Then
                 mdtItems = New DataTable()
@@ -201,8 +201,8 @@ Public Class clsDEItems
             Dim strFind(1) As String
             ' Unlike FindItem, the warehouse code is not trimmed, so surrounding spaces count
             ' toward the width.
-            strFind(0) = pstrWhseCd.PadRight(Val(strIDTColumnLength(1)))
-            strFind(1) = pstrItemNum.PadLeft(Val(strIDTColumnLength(2)), "0")
+            strFind(0) = pstrWhseCd.PadRight(Val(strIDTColumnLength(enumIDTColumns.inteColWhseCd)))
+            strFind(1) = pstrItemNum.PadLeft(Val(strIDTColumnLength(enumIDTColumns.inteColItem)), "0")
 
             If mdtItems Is Nothing Then
                 mdtItems = New DataTable()
@@ -694,8 +694,8 @@ ParseTheCode:
             ' The key is warehouse (column 1) plus item number (column 2), and FindItem and
             ' FindWhseItem depend on it. Two rows with the same pair make this assignment fail and
             ' the load report False, though the rows stay in the table.
-            dcPkey(0) = mdtItems.Columns.Item(1)
-            dcPkey(1) = mdtItems.Columns.Item(2)
+            dcPkey(0) = mdtItems.Columns.Item(enumIDTColumns.inteColWhseCd)
+            dcPkey(1) = mdtItems.Columns.Item(enumIDTColumns.inteColItem)
             mdtItems.PrimaryKey = dcPkey
 
 
