@@ -26,7 +26,7 @@ Partial Public Class DiaDEWOrderEdit
             ' Open pdf file.
             Dim strAppPath As String = modDACglobals.objSettings.strInstallPath & "DEHelp\DENewOrderHdr.pdf"
 
-            Select Case CStr(mobjOrder.mstrOrderType)
+            Select Case mobjOrder.mstrOrderType
                 Case "O" ' Order
                     ' Both branches pick the lines document on tab index 1. The grid row count
                     ' only changes the other tabs, where an empty grid gets the new-order header

@@ -270,7 +270,7 @@ Partial Public Class DiaDEWOrderEdit
 
             strBarCodeData = mclsBarCodes.barCodes.Item(pintIndex).barcode
 
-            Dim strReadableSymbology As String = CStr(mclsBarCodes.barCodes.Item(pintIndex).readableSymbology).ToUpper
+            Dim strReadableSymbology As String = mclsBarCodes.barCodes.Item(pintIndex).readableSymbology.ToUpper
 
             ' In CODE 39, a leading Q or U marks a quantity or unit modifier, which the caller
             ' skips. Every other code, and every code of another symbology, is an item number. An
@@ -310,7 +310,7 @@ Partial Public Class DiaDEWOrderEdit
             intIndex = pintIndex + 1
 
             strBarCodeData = mclsBarCodes.barCodes.Item(intIndex).barcode
-            Dim strReadableSymbology As String = CStr(mclsBarCodes.barCodes.Item(intIndex).readableSymbology).ToUpper
+            Dim strReadableSymbology As String = mclsBarCodes.barCodes.Item(intIndex).readableSymbology.ToUpper
             If strReadableSymbology = "CODE 39" Then
                 If strBarCodeData.Substring(0, 1) = "U" Then
                     ' Val of the digits after U. U3 gives 3, and U with no digits gives 0, which
@@ -348,7 +348,7 @@ Partial Public Class DiaDEWOrderEdit
                     Exit While
                 End If
                 strBarCodeData = mclsBarCodes.barCodes.Item(intIndex).barcode
-                Dim strReadableSymbology As String = CStr(mclsBarCodes.barCodes.Item(intIndex).readableSymbology).ToUpper
+                Dim strReadableSymbology As String = mclsBarCodes.barCodes.Item(intIndex).readableSymbology.ToUpper
                 ' Quantity codes are accepted as CODE 39 or 3OF9. Item and unit detection only
                 ' recognise CODE 39, so a 3OF9 code starting with Q or U is still treated as an
                 ' item number.

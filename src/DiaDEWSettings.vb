@@ -36,7 +36,7 @@ Public Class DiaDEWSettings
             MsgBox(pstrMessage, MsgBoxStyle.Information, gstrAppName & " - Message")
         End If
         mstrLog &= mstrError & vbCrLf
-        Me.lblMessage.Text = CStr(mstrError)
+        Me.lblMessage.Text = mstrError
     End Sub
 
     Private Sub DiaDEWSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

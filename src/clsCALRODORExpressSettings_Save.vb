@@ -154,11 +154,9 @@ Partial Public Class clsCALRODORExpressSettings
             ' skipped. The outcome is then carried in mstrMessage or mstrError, and this
             ' method returns False.
             If CreateLocalDeviceFile() Then
-                mstrMessage.ToString()
                 ' The local DAT is uploaded on every test that passes, including when it already
                 ' existed locally.
                 If Not SendLocalDeviceFile() Then Throw New Exception("Could not send device file to remote server.")
-                mstrMessage.ToString()
             Else
                 Return False
             End If

@@ -81,7 +81,7 @@ MyErr:
     Public Function PutFile(ByVal hConnectHandel As Long, ByVal sSourcepath As String, ByVal sSourceFileName As String, Optional ByVal sDestPath As String = "\", Optional ByVal lTransferType As TransferType = TransferType.FTP_TRANSFER_TYPE_BINARY) As Boolean
         On Error GoTo MyErr
 
-        If FtpPutFile(hConnectHandel, CStr(sSourcepath & "\" & sSourceFileName), CStr(sDestPath & "\" & sSourceFileName), lTransferType, 0) = True Then
+        If FtpPutFile(hConnectHandel, sSourcepath & "\" & sSourceFileName, sDestPath & "\" & sSourceFileName, lTransferType, 0) = True Then
             PutFile = True
         Else
             iErrorCode = Err.LastDllError
@@ -104,7 +104,7 @@ MyErr:
     Public Function GetFile(ByVal hConnectHandel As Long, ByVal sSourcepath As String, ByVal sSourceFileName As String, Optional ByVal sDestPath As String = "\", Optional ByVal sExtension As String = "", Optional ByVal lTransferType As TransferType = TransferType.FTP_TRANSFER_TYPE_BINARY) As Boolean
         On Error GoTo MyErr
 
-        If FtpGetFile(hConnectHandel, CStr(sSourcepath & sSourceFileName), CStr(sDestPath & "\" & IIf(sExtension = "", sSourceFileName, Mid(sSourceFileName, 1, InStr(sSourceFileName, ".")) & sExtension)), False, &H800, lTransferType, 0) = True Then
+        If FtpGetFile(hConnectHandel, sSourcepath & sSourceFileName, sDestPath & "\" & IIf(sExtension = "", sSourceFileName, Mid(sSourceFileName, 1, InStr(sSourceFileName, ".")) & sExtension), False, &H800, lTransferType, 0) = True Then
             GetFile = True
         Else
             iErrorCode = Err.LastDllError
@@ -125,7 +125,7 @@ MyErr:
     Public Function DeleteFile(ByVal hConnectHandel As Long, ByVal sFileName As String, Optional ByVal sDestPath As String = "\") As Boolean
         On Error GoTo MyErr
 
-        If FtpDeleteFile(hConnectHandel, CStr(sDestPath & sFileName)) = True Then
+        If FtpDeleteFile(hConnectHandel, sDestPath & sFileName) = True Then
             DeleteFile = True
         Else
             iErrorCode = Err.LastDllError
@@ -144,7 +144,7 @@ MyErr:
         On Error GoTo MyErr
 
 
-        If FtpRenameFile(hConnectHandel, CStr(sPath & "\" & sOldFileName), CStr(sPath & "\" & sNewFileName)) = True Then
+        If FtpRenameFile(hConnectHandel, sPath & "\" & sOldFileName, sPath & "\" & sNewFileName) = True Then
             RenameFile = True
         Else
             iErrorCode = Err.LastDllError
@@ -161,7 +161,7 @@ MyErr:
     Public Function CreateDir(ByVal hConnectHandel As Long, ByVal sPath As String, ByVal sDirName As String) As Boolean
         On Error GoTo MyErr
 
-        If FtpCreateDirectory(hConnectHandel, CStr(sPath & "\" & sDirName)) = True Then
+        If FtpCreateDirectory(hConnectHandel, sPath & "\" & sDirName) = True Then
             CreateDir = True
         Else
             iErrorCode = Err.LastDllError
@@ -178,7 +178,7 @@ MyErr:
     Public Function SetCurrDir(ByVal hConnectHandel As Long, ByVal sAbsPath As String) As Boolean
         On Error GoTo MyErr
 
-        If CStr(FtpSetCurrentDirectory(hConnectHandel, sAbsPath)) = True Then
+        If FtpSetCurrentDirectory(hConnectHandel, sAbsPath) = True Then
             SetCurrDir = True
         Else
             iErrorCode = Err.LastDllError

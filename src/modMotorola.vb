@@ -21,7 +21,7 @@ Module modMotorola
 
                 Try
                     ' A line with fewer than two fields falls back to today's date.
-                    objBarCode.dateTime = CStr(strlines(0) & " " & strlines(1))
+                    objBarCode.dateTime = strlines(0) & " " & strlines(1)
                 Catch ex As Exception
                     objBarCode.dateTime = CStr(Today)
                 End Try
