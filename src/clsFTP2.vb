@@ -494,9 +494,10 @@ Public Class cFtp
     End Function
     Private Function SetTime(ByVal oTime As Date) As FILETIME
         Dim ft As FILETIME
-        Dim nT64 As Int64 = oTime.Ticks - New Date(1601, 1, 1).Ticks
-        ft.dwLowDateTime = CUInt(nT64 And &HFFFFFFFFL)
-        ft.dwHighDateTime = CUInt((nT64 >> 32) And &HFFFFFFFFL)
+        Dim b0() As Byte = BitConverter.GetBytes(oTime.Ticks - New Date(1601, 1, 1).Ticks)
+        ' The reverse of GetTime: bytes 0-3 are the low half and bytes 4-7 the high half.
+        ft.dwLowDateTime = BitConverter.ToInt32(b0, 0)
+        ft.dwHighDateTime = BitConverter.ToInt32(b0, 4)
         Return ft
     End Function
 
