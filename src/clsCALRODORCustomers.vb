@@ -178,7 +178,7 @@ Public Class clsCALRODORCustomers
 					strTempSub = strLine.Substring(intSubStrStartPos, objRecord.mintSlsmnNoLength)
 					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
 				Catch exc As Exception
-					objRecord.mstrSlsmnNo = strLine.Substring(Math.Min(intSubStrStartPos, strLine.Length)).PadRight(objRecord.mintSlsmnNoLength)
+					objRecord.mstrSlsmnNo = Mid(strLine, intSubStrStartPos + 1).PadRight(objRecord.mintSlsmnNoLength)
 				End Try
 				
 				' The number is compared exactly as stored, all 6 characters. Unlike FindCustomer,
@@ -284,7 +284,7 @@ Public Class clsCALRODORCustomers
 					strTempSub = strLine.Substring(intSubStrStartPos, objRecord.mintSlsmnNoLength)
 					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
 				Catch exc As Exception
-					objRecord.mstrSlsmnNo = strLine.Substring(Math.Min(intSubStrStartPos, strLine.Length)).PadRight(objRecord.mintSlsmnNoLength)
+					objRecord.mstrSlsmnNo = Mid(strLine, intSubStrStartPos + 1).PadRight(objRecord.mintSlsmnNoLength)
 				End Try
 				
 				' Pads on the right to the 6-character field width, so "42" becomes "42    " and
@@ -389,7 +389,7 @@ Public Class clsCALRODORCustomers
 					strTempSub = strLine.Substring(intSubStrStartPos, objRecord.mintSlsmnNoLength)
 					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
 				Catch exc As Exception
-					objRecord.mstrSlsmnNo = strLine.Substring(Math.Min(intSubStrStartPos, strLine.Length)).PadRight(objRecord.mintSlsmnNoLength)
+					objRecord.mstrSlsmnNo = Mid(strLine, intSubStrStartPos + 1).PadRight(objRecord.mintSlsmnNoLength)
 				End Try
 				
 				' The list to match against comes from objSettings.strCorpCustNos, not from a
@@ -496,7 +496,7 @@ Public Class clsCALRODORCustomers
 					strTempSub = strLine.Substring(intSubStrStartPos, objRecord.mintSlsmnNoLength)
 					objRecord.mstrSlsmnNo = strTempSub.PadLeft(objRecord.mintSlsmnNoLength)
 				Catch exc As Exception
-					objRecord.mstrSlsmnNo = strLine.Substring(Math.Min(intSubStrStartPos, strLine.Length)).PadRight(objRecord.mintSlsmnNoLength)
+					objRecord.mstrSlsmnNo = Mid(strLine, intSubStrStartPos + 1).PadRight(objRecord.mintSlsmnNoLength)
 				End Try
 				
 				Call Add(objRecord)

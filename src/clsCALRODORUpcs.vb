@@ -89,7 +89,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrUPCcode = strColumn.PadLeft( _
                                 objUpc.mintUPCcodeLength)
                 Catch
-                    objUpc.mstrUPCcode = tailOf(strLine, intIndex)
+                    objUpc.mstrUPCcode = Mid(strLine, intIndex + 1)
                 End Try
 
                 ' Get ItemNo of object.
@@ -102,7 +102,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrItemNo = strColumn.PadLeft( _
                                 objUpc.mintItemNoLength)
                 Catch
-                    objUpc.mstrItemNo = tailOf(strLine, intIndex).PadLeft( _
+                    objUpc.mstrItemNo = Mid(strLine, intIndex + 1).PadLeft( _
                                 objUpc.mintItemNoLength)
                 End Try
 
@@ -114,7 +114,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrUnit = strColumn.PadLeft( _
                                 objUpc.mintUnitLength)
                 Catch
-                    objUpc.mstrUnit = tailOf(strLine, intIndex).PadLeft( _
+                    objUpc.mstrUnit = Mid(strLine, intIndex + 1).PadLeft( _
                                 objUpc.mintUnitLength)
                 End Try
 
@@ -126,7 +126,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrEffDate = strColumn.PadLeft( _
                                 objUpc.mintEffDateLength)
                 Catch
-                    objUpc.mstrEffDate = tailOf(strLine, intIndex).PadLeft( _
+                    objUpc.mstrEffDate = Mid(strLine, intIndex + 1).PadLeft( _
                                 objUpc.mintEffDateLength)
                 End Try
 
@@ -138,7 +138,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrSeqNo = strColumn.PadLeft( _
                                 objUpc.mintSeqNoLength)
                 Catch
-                    objUpc.mstrSeqNo = tailOf(strLine, intIndex).PadLeft( _
+                    objUpc.mstrSeqNo = Mid(strLine, intIndex + 1).PadLeft( _
                                 objUpc.mintSeqNoLength)
                 End Try
 
@@ -150,7 +150,7 @@ Public Class clsCALRODORUpcs
                     objUpc.mstrStatus = strColumn.PadLeft( _
                                 objUpc.mintStatusLength)
                 Catch
-                    objUpc.mstrStatus = tailOf(strLine, intIndex).PadLeft( _
+                    objUpc.mstrStatus = Mid(strLine, intIndex + 1).PadLeft( _
                                 objUpc.mintStatusLength)
                 End Try
 
@@ -166,11 +166,6 @@ Public Class clsCALRODORUpcs
             mstrError &= "::getObjects-" & excep.Message
             Return False
         End Try
-    End Function
-
-    Private Function tailOf(ByVal pstrLine As String, ByVal pintIndex As Integer) As String
-        If pstrLine Is Nothing OrElse pintIndex >= pstrLine.Length Then Return ""
-        Return pstrLine.Substring(pintIndex)
     End Function
 
     Public Function FindUPC(ByVal pstrUPC As String) As _

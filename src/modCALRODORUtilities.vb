@@ -515,12 +515,7 @@ Module modCALRODORUtilities
                 Using responseStream As Stream = response.GetResponseStream()
                     ' The body is copied byte for byte, overwriting any existing local file.
                     Using writer As New FileStream(pstrPathFile, FileMode.Create, FileAccess.Write)
-                        Dim buffer(8191) As Byte
-                        Dim intRead As Integer = responseStream.Read(buffer, 0, buffer.Length)
-                        Do While intRead > 0
-                            writer.Write(buffer, 0, intRead)
-                            intRead = responseStream.Read(buffer, 0, buffer.Length)
-                        Loop
+                        responseStream.CopyTo(writer)
                     End Using
                 End Using
 
