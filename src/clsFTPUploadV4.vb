@@ -91,10 +91,7 @@ Public Class clsFTPUploadV4
         Catch ex As Exception
             mstrError = ex.Message
             pstrLog = pstrLog & mstrError
-            Try
-                If ftps.IsConnected Then ftps.Close()
-            Catch
-            End Try
+            CloseAfterError()
             Return False
         End Try
     End Function
@@ -192,10 +189,7 @@ Public Class clsFTPUploadV4
         Catch ex As Exception
             mstrError = ex.Message
             pstrLog = pstrLog & mstrError
-            Try
-                If ftps.IsConnected Then ftps.Close()
-            Catch
-            End Try
+            CloseAfterError()
             Return False
         End Try
     End Function
@@ -267,10 +261,7 @@ Public Class clsFTPUploadV4
         Catch ex As Exception
             mstrError = ex.Message
             pstrLog = pstrLog & mstrError
-            Try
-                If ftps.IsConnected Then ftps.Close()
-            Catch
-            End Try
+            CloseAfterError()
             Return False
         End Try
     End Function
@@ -332,10 +323,7 @@ Public Class clsFTPUploadV4
             Return True
         Catch ex As Exception
             mstrError = ex.Message
-            Try
-                If ftps.IsConnected Then ftps.Close()
-            Catch
-            End Try
+            CloseAfterError()
             Return False
         End Try
     End Function
@@ -400,10 +388,7 @@ Public Class clsFTPUploadV4
             Return True
         Catch ex As Exception
             mstrError = ex.Message
-            Try
-                If ftps.IsConnected Then ftps.Close()
-            Catch
-            End Try
+            CloseAfterError()
             Return False
         End Try
     End Function
@@ -414,4 +399,16 @@ Public Class clsFTPUploadV4
 
         End Try
     End Function
+
+    ''' <summary>
+    ''' Closes the shared session left open by a failed call; an error while closing is ignored so
+    ''' the caller's own error stands.
+    ''' </summary>
+    Private Sub CloseAfterError()
+        Try
+            If ftps.IsConnected Then ftps.Close()
+        Catch
+        End Try
+    End Sub
+
 End Class
