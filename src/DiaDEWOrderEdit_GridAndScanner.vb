@@ -189,8 +189,8 @@ Partial Public Class DiaDEWOrderEdit
 
             Select Case objSettings.intScanType
                 Case enumScanType.capiScanType.direct
-                    ' Clear returns False only when an exception is thrown. Device error codes are
-                    ' reported on the status line and still return True.
+                    ' Clear returns False when the device reports an error code or an exception is
+                    ' thrown.
                     If Not Clear() Then Throw New Exception(mstrError)
                     ' Only the direct and CS3070 sources set the already-loaded flag, so only they
                     ' reset it here.
@@ -231,16 +231,16 @@ Partial Public Class DiaDEWOrderEdit
             lngError = clearDevice(lngCommPort)
 
             ' Code 0 is success, 1 means the device could not be initialized, and 2 or anything
-            ' else means the clear failed.
+            ' else means the clear failed, which returns False with the text in mstrError.
             Select Case lngError
                 Case 0
                     strMessage("Data clear successfully!", 0)
                 Case 1
-                    strMessage("Could not initialize the device at comm port " & lngCommPort, 0)
+                    Throw New Exception("Could not initialize the device at comm port " & lngCommPort)
                 Case 2
-                    strMessage("Could not clear the data on the device at comm port " & lngCommPort, 0)
+                    Throw New Exception("Could not clear the data on the device at comm port " & lngCommPort)
                 Case Else
-                    strMessage("Could not clear the data on the device at comm port " & lngCommPort, 0)
+                    Throw New Exception("Could not clear the data on the device at comm port " & lngCommPort)
             End Select
 
             Return True
@@ -351,8 +351,7 @@ Partial Public Class DiaDEWOrderEdit
                     MsgBoxStyle.YesNoCancel, "CALRODOR Express - Load Items Again?") = MsgBoxResult.Yes Then
                         If Not ReceiveDataViaCS3070() Then Throw New Exception(mstrError)
                         If objSettings.blnClearScanner Then
-                            ' Unlike Clear, ClearCS3070 returns False on a failed clear, which
-                            ' keeps the flag set.
+                            ' As with Clear, a failed clear returns False and keeps the flag set.
                             If Not ClearCS3070() Then
                                 strMessage("Items loaded and scanner could not be cleared.", 1)
                                 mblnAlreadyLoaded = True

@@ -82,17 +82,17 @@ Public Class DiaDEWOrderLine
                 lblUnit.Visible = True
             End If
 
-            ' The text built below must match PopulateUnitCBO's "n-" plus untrimmed unit name
-            ' exactly, or no item matches.
+            ' The text built below selects the entry of PopulateUnitCBO's "n-" plus untrimmed unit
+            ' name that matches it exactly. A unit the list leaves out is kept as the box's text.
             dblTemp = Val(mobjItem.strUnit)
             If dblTemp = 1 Then
-                cboUnit.SelectedItem = CStr(Val(mobjItem.strUnit)) & "-" & mobjItem.objDEItem.strUM1
+                cboUnit.Text = CStr(Val(mobjItem.strUnit)) & "-" & mobjItem.objDEItem.strUM1
             ElseIf dblTemp = 2 Then
-                cboUnit.SelectedItem = CStr(Val(mobjItem.strUnit)) & "-" & mobjItem.objDEItem.strUM2
+                cboUnit.Text = CStr(Val(mobjItem.strUnit)) & "-" & mobjItem.objDEItem.strUM2
             ElseIf dblTemp = 3 Then
-                cboUnit.SelectedItem = CStr(Val(mobjItem.strUnit)) & "-" & mobjItem.objDEItem.strUM3
+                cboUnit.Text = CStr(Val(mobjItem.strUnit)) & "-" & mobjItem.objDEItem.strUM3
             ElseIf dblTemp = 4 Then
-                cboUnit.SelectedItem = CStr(Val(mobjItem.strUnit)) & "-" & mobjItem.objDEItem.strUM4
+                cboUnit.Text = CStr(Val(mobjItem.strUnit)) & "-" & mobjItem.objDEItem.strUM4
             Else
                 ' Index 0 is "None", which Val turns into unit 0 when saved.
                 cboUnit.SelectedIndex = 0

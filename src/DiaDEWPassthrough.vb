@@ -470,7 +470,7 @@ Public Class DiaDEWPassthrough
                             End If
                         Else
                             'if there was an item code already then create the item
-                            intQty = 0
+                            intQty = 1
                             ' Clearing the flag means a Q scan after this item starts a new
                             ' quantity. Consecutive Q scans add up: item, Q2, Q3 gives 5.
                             blnHaveQuantity = False
@@ -875,9 +875,8 @@ Public Class DiaDEWPassthrough
     End Function
 
     ''' <summary>
-    ''' The device return code only picks the status message and sets mstrError through
-    ''' ProcessReturnCode. This function returns True for every code, so ClearData carries on after
-    ''' a failed device clear.
+    ''' The device return code picks the status message, and ProcessReturnCode gives the result and
+    ''' sets mstrError, so ClearData stops after a failed device clear.
     ''' </summary>
     Private Function Clear() As Boolean
         Try
@@ -899,9 +898,7 @@ Public Class DiaDEWPassthrough
                     strMessage("Could not clear the data on the device at comm port " & lngCommPort)
             End Select
 
-            ProcessReturnCode("C", lngRCode)
-
-            Return True
+            Return ProcessReturnCode("C", lngRCode)
 
         Catch ex As Exception
             mstrError = ex.Message

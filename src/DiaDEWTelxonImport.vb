@@ -148,6 +148,7 @@ Public Class DiaDEWTelxonImport
             Dim pstrLine As String = ""
             Dim intIndexOrder As Integer = -1
             Dim intIndexOrderEnd As Integer = -1
+            Dim intOrders As Integer = 0
 
             For i As Short = 0 To pstrLines.Count - 1
 
@@ -164,7 +165,8 @@ Public Class DiaDEWTelxonImport
                     lbxCommMessages.Items.Add("")
                     ' The order runs from # through !.
                     lbxCommMessages.Items.Add(pstrLine.Substring(intIndexOrder, intIndexOrderEnd - intIndexOrder + 1))
-                    ProcessOrders(pstrLine.Substring(intIndexOrder, intIndexOrderEnd - intIndexOrder + 1))
+                    intOrders += 1
+                    ProcessOrders(pstrLine.Substring(intIndexOrder, intIndexOrderEnd - intIndexOrder + 1), intOrders)
                 Else
                     'Place line in order
                     lbxCommMessages.Items.Add(pstrLine)
@@ -178,7 +180,7 @@ Public Class DiaDEWTelxonImport
 
     End Sub
 
-    Private Sub ProcessOrders(ByVal pstrLine As String)
+    Private Sub ProcessOrders(ByVal pstrLine As String, ByVal pintOrderIndex As Integer)
 
         'Create table for order header
         'Columns are order index, salesrep, customer, route, message
@@ -191,9 +193,9 @@ Public Class DiaDEWTelxonImport
             pdtOrder.Columns.Add("Route")
             pdtOrder.Columns.Add("Message")
 
-            ' Every call builds new tables and rebinds both grids. When one message holds several
-            ' order pieces, the grids show the tables from the last piece parsed.
-            dgOrdHdr.DataSource = pdtOrder
+            ' The first order piece of a message binds new tables to both grids. Each later piece
+            ' adds its rows to the tables already bound.
+            If pintOrderIndex = 1 Then dgOrdHdr.DataSource = pdtOrder Else pdtOrder = dgOrdHdr.DataSource
 
             'Create table for order lines
             'Columns are order index, line index, item, quantity
@@ -203,11 +205,10 @@ Public Class DiaDEWTelxonImport
             pdtOrderLines.Columns.Add("LineIndex")
             pdtOrderLines.Columns.Add("Item")
             pdtOrderLines.Columns.Add("Quantity")
+            If pintOrderIndex > 1 Then pdtOrderLines = dgOrdLines.DataSource
 
-
-            ' pintOrderIndex is never advanced here, so every header and line row built in one
-            ' call carries Index 1. CreateDetailRecord matches lines to headers by this value.
-            Dim pintOrderIndex As Integer = 1
+            ' Every header and line row built in one call carries the piece's number as Index.
+            ' CreateDetailRecord matches lines to headers by this value.
             Dim gintIndex As Integer = 1
             Dim dr As DataRow
             Dim charSeq() As Char
@@ -819,7 +820,7 @@ Public Class DiaDEWTelxonImport
                     ' The result is 13 item characters. For example, "472" becomes "000472"
                     ' followed by seven blanks, and "14720-6" is padded right to 13.
                     If pstrTemp.Trim.Length > 13 Then
-                        pstrDetailRecord += pstrTemp.Trim.Substring(1, 13)
+                        pstrDetailRecord += pstrTemp.Trim.Substring(0, 13)
                     ElseIf pstrTemp.Trim.Length < 6 Then
                         pstrDetailRecord += pstrTemp.PadLeft(6, "0")
                         pstrDetailRecord += "       "

@@ -148,9 +148,9 @@ Partial Public Class clsCALRODORExpressSettings
             If LoadRegistryValue("LastOrderNumber", strTemp, mintLastOrderNumber, mstrError) = False Then
                 Throw New Exception(mstrError)
             Else
-                ' On first run the stored value is empty, and CInt("") throws. This then returns
-                ' False, even though LoadRegistryValue has just written the default.
-                mintLastOrderNumber = CInt(strTemp)
+                ' On first run the stored value is empty and LoadRegistryValue has just written the
+                ' default, so the number in memory is kept.
+                If strTemp <> "" Then mintLastOrderNumber = CInt(strTemp)
             End If
 
             mstrMessage = "Settings loaded."

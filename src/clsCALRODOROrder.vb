@@ -375,6 +375,9 @@ Public Class clsCALRODOROrder
                             objSettings.intLastOrderNumber = i
                             objSettings.SaveSettings()
                         End If
+                        ' Each order starts as a plain order, and InternalLoadHeader makes it a
+                        ' credit when its route starts with "CR".
+                        mstrOrderType = "O"
                         InternalLoadHeader(strLine)
                         intHCount += 1
                     ElseIf mstrRcdType = "I" Then
@@ -383,7 +386,9 @@ Public Class clsCALRODOROrder
                         InternalLoadWarehouse(strLine)
                     End If
                 Catch innerex As Exception
-                    Exit Do
+                    ' A line too short for the record type, such as the empty line SaveToRCVFile
+                    ' writes after each order, is skipped and reading goes on.
+                    Continue Do
                 End Try
             Loop
             ' Saves the last order, which no following header triggered. A file with no header
@@ -532,7 +537,7 @@ Public Class clsCALRODOROrder
             If mstrOrderItemCnt = strNull Then
                 ' Derived only while still empty. Once set, later changes to the lines do not
                 ' change it.
-                mstrOrderItemCnt = mobjLines.Count
+                mstrOrderItemCnt = objLines.Count
             End If
             strValue = mstrOrderItemCnt
             If strValue.Trim.Length = 3 Then
@@ -546,7 +551,7 @@ Public Class clsCALRODOROrder
                 Dim intTmp As Integer = 0
                 ' Items are 1-based here. The piece count sums Val of each quantity: "002", "010"
                 ' and "001" give 13, written as "00013".
-                For i As Integer = 1 To mobjLines.Count
+                For i As Integer = 1 To objLines.Count
                     If Not mobjLines.Item(i).mstrQty Is DBNull.Value Then
                         intTmp += Val(mobjLines.Item(i).mstrQty)
                     End If
@@ -647,10 +652,9 @@ Public Class clsCALRODOROrder
                         ' This block runs before the route block below, so the "SHIP " prefix
                         ' carries the route as it stood before it is replaced by "PREBOK". The
                         ' prefix plus six route characters take 11 of the 23 message columns,
-                        ' leaving 12 for the text before the cut below.
+                        ' leaving 12 for the text before the cut below. A message that already
+                        ' starts with the prefix, as a reloaded prebook's does, keeps it as it is.
                         If Not mstrMessage.IndexOf("SHIP ") = 0 Then
-                            mstrMessage = "SHIP " & mstrRoute.PadRight(6) & mstrMessage
-                        Else
                             mstrMessage = "SHIP " & mstrRoute.PadRight(6) & mstrMessage
                         End If
                     Case "Labels", "L"
@@ -1005,7 +1009,7 @@ Public Class clsCALRODOROrder
             ElseIf intTmp > 99999 Then
                 strReturn = "00000"
             Else
-                strReturn = intTmp.ToString
+                strReturn = intTmp.ToString.PadLeft(pintLen, "0")
             End If
             If strReturn.Length < pintLen Then
                 mstrError = "Invalid Price for item " & pstrItem & "(" & strReturn & "). Price not changed. "

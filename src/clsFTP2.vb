@@ -104,9 +104,9 @@ Public Class clsFTP2
             '
             ' Connect to the FTP server.
             '
-            strSite = "203.0.113.10"
-            strUserName = "ftpuser"
-            strPassword = "<ftp-password>"
+            strSite = objSettings.strHostFTPSite
+            strUserName = objSettings.strHostUsername
+            strPassword = objSettings.strHostPassword
             strDirName = ""
             strDirSource = ""
             '

@@ -31,9 +31,9 @@ Module modMotorola
                     objBarCode.barCode = ""
                 End Try
 
-                ' A line with fewer than three fields throws here and ends reading; the codes
-                ' gathered so far are still returned.
-                Select Case strlines(2)
+                ' A line with fewer than three fields has no code, and no barcode either, so it
+                ' is left out below and reading goes on.
+                Select Case If(strlines.Length > 2, strlines(2), "")
                     Case "0A"
                         ' The same code "0A" is named EAN8 for an 8-character barcode and UPC-A
                         ' for any other length.
