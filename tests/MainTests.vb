@@ -15,9 +15,10 @@ Public Class MainTests
         Fresh()
         UseTestHost()
         objSettings.strCustNo = "001234"
-        Dim strOrder As String = "X001234000017O00100002.ORD"
+        ' A pre-book whose message already holds the ship prefix, and a priced line.
+        Dim strOrder As String = "X001234000017P00100002.ORD"
         Directory.CreateDirectory(objSettings.strLocalExportPath)
-        File.WriteAllText(objSettings.strLocalExportPath & "\" & strOrder, "W" & vbCrLf & "H      00001234" & vbCrLf & "I000123       002+ 0000000 " & vbCrLf)
+        File.WriteAllText(objSettings.strLocalExportPath & "\" & strOrder, "W" & vbCrLf & "H      00001234  SHIP 123124BACK DOOR   261215PREBOK" & vbCrLf & "I000123       002+ 0001299 " & vbCrLf)
         File.Delete(Path.Combine(HostDir("IN"), "C001234A.100"))
         File.Delete(Path.Combine(HostDir("IN"), "C001234A.101"))
         Dim strFailed As String = "", strSent As String = ""
@@ -35,8 +36,9 @@ Public Class MainTests
         Assert.EndsWith("|" & strOrder, strFailed)
         Assert.Equal("Orders sent.|0", strSent)
         Dim strRCV As String = File.ReadAllText(Path.Combine(HostDir("IN"), "C001234A.100"))
-        Assert.StartsWith("H      00001234", strRCV)
-        Assert.Contains(vbCrLf & "I000123       002+", strRCV)
+        ' Each send loads and saves the order again: the prefix is not added twice, the price stays.
+        Assert.StartsWith("H      00001234  SHIP 123124BACK DOOR   261215PREBOK", strRCV)
+        Assert.Contains(vbCrLf & "I000123       002+ 0001299", strRCV)
         Assert.Equal("", File.ReadAllText(Path.Combine(HostDir("IN"), "C001234A.101")))
         Assert.True(File.Exists(objSettings.strLocalSavePath & "\S" & strOrder.Substring(1)))
         Assert.Empty(Directory.GetFiles(objSettings.strLocalExportPath, "*.ORD"))

@@ -365,20 +365,27 @@ Public Class OrderTests
         objSettings.blnAllowPrebooks = True
         objSettings.blnAllowRoutes = True
         objSettings.blnAllowPOs = True
-        ' Credit: a reason of at most 4 characters, written after CR; lines carry "-".
+        objSettings.blnDefaultCreditsToUM1 = True
+        ' Credit: a reason of at most 4 characters, written after CR; lines carry "-" and unit 1,
+        ' which a line edit keeps though its list leaves out the selling unit.
         NewOrder(Sub(f)
                      f.cboOrderType.SelectedItem = "Credit"
                      Type(f.txtRoute, "R12345")
                      Type(f.txtPO, "PO-0123456789012345678901")
                      Type(f.txtMessage, "DAMAGED IN TRANSIT, RETURNED")
-                     KeyItem(f, "123", "2")
+                     KeyItem(f, "123", "5")
+                     Run(Sub() LineMenu(f, "000123", f.EditToolStripMenuItem), OnSafe(Of DiaDEWOrderLine)(
+                         Sub(l)
+                             l.txtQty.Text = "2"
+                             l.btnSave.PerformClick()
+                         End Sub))
                      f.btnSave.PerformClick()
                  End Sub).Close()
         Dim strFile = Assert.Single(OrderFiles())
         Assert.Equal("X001234000001C00100002.ORD", strFile)
         Dim lines = OrderText(strFile).Split({vbCrLf}, StringSplitOptions.None)
         Assert.Equal("H      00001234  DAMAGED IN TRANSIT, RE       CRR123PO-0123456789012345678D", lines(1))
-        Assert.Equal("I000123       002- 0000000  ", lines(2))
+        Assert.Equal("I000123       002-10000000  ", lines(2))
         File.Delete(Path.Combine(Root, "OrdersToExport", strFile))
         ' Pre-book: a six-character ship date and a message of 12 go into the message field.
         NewOrder(Sub(f)

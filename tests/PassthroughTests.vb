@@ -25,17 +25,23 @@ Public Class PassthroughTests
                            OnForm(Of DiaDEWPassthrough)(Sub(f)
                                                             f.btnGetLines.PerformClick()
                                                             strCounts = f.lblItemCnt.Text & " " & f.lblPieceCnt.Text & " " & f.lblSeqNo.Text
-                                                            ' The next order takes the next number.
-                                                            File.WriteAllText(objSettings.strPathFileLoadText, "100002 1" & vbLf)
+                                                            ' The next order takes the next number; a Code 39 item scanned
+                                                            ' twice on the collector counts two pieces.
+                                                            objSettings.intScanType = 0
+                                                            ScanTests.OpticonScans("CODE 39,100002", "CODE 39,100002")
                                                             f.btnGetLines.PerformClick()
-                                                            strCounts &= " " & f.lblSeqNo.Text
+                                                            strCounts &= " " & f.lblPieceCnt.Text & " " & f.lblSeqNo.Text
+                                                            ' A collector that can't be cleared fails the clear.
+                                                            Environment.SetEnvironmentVariable("OPTICON_SCANS", Path.Combine(Root, "none.txt"))
+                                                            strCounts &= " " & f.GetType.GetMethod("ClearData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+                                                            objSettings.intScanType = 1
                                                             ' The scan file was cleared, so another retrieval finds nothing.
                                                             f.BeginInvoke(Sub()
                                                                               f.btnGetLines.PerformClick()
                                                                               f.Close()
                                                                           End Sub)
                                                         End Sub))
-        Assert.Equal("3 9 1 2", strCounts)
+        Assert.Equal("3 9 1 2 2 False", strCounts)
         Assert.False(File.Exists(objSettings.strPathFileLoadText))
         Assert.Contains(Messages, Function(m) m.StartsWith("File NOT Found"))
         Dim strSaved As String = File.ReadAllText(Path.Combine(objSettings.strLocalSavePath, "S001234000001O00300009.ORD"))
@@ -45,7 +51,7 @@ Public Class PassthroughTests
             Assert.Equal({"I100001       004+ 0000000  ", "I012345678905 003+ 0000000  ", "I100002       002+ 0000000  "},
                          strOrder.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(s) s.StartsWith("I")))
         Next
-        Assert.True(File.Exists(Path.Combine(objSettings.strLocalSavePath, "S001234000002O00100001.ORD")))
+        Assert.True(File.Exists(Path.Combine(objSettings.strLocalSavePath, "S001234000002O00100002.ORD")))
         Assert.Empty(Directory.GetFiles(objSettings.strLocalExportPath, "*.ORD"))
     End Sub
 End Class

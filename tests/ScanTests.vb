@@ -36,10 +36,10 @@ Public Class ScanTests
         Return strFile
     End Function
 
-    ''' <summary>A Motorola CS3070 file of "date,time,code,barcode" lines, named in the settings.</summary>
+    ''' <summary>A Motorola CS3070 file of "date,time,code,barcode" lines, named in the settings; "" is a blank line.</summary>
     Private Shared Function MotorolaScans(ParamArray pstrScans() As String) As String
         objSettings.strPathFileLoadCS3070 = Path.Combine(Root, "Barcodes.txt")
-        File.WriteAllLines(objSettings.strPathFileLoadCS3070, pstrScans.Select(Function(s) "12/15/26,10:00:00," & s))
+        File.WriteAllLines(objSettings.strPathFileLoadCS3070, pstrScans.Select(Function(s) If(s = "", s, "12/15/26,10:00:00," & s)))
         Return objSettings.strPathFileLoadCS3070
     End Function
 
@@ -55,7 +55,8 @@ Public Class ScanTests
     Public Sub CollectionDeviceTestAndClear()
         Fresh()
         Dim strOpticon As String = OpticonScans("UPC-A,012345678905", "CODE 39,Q5")
-        Dim strMotorola As String = MotorolaScans("0A,012345678905", "01,Q3")
+        ' A blank line between scans is passed over.
+        Dim strMotorola As String = MotorolaScans("0A,012345678905", "", "01,Q3")
         Dim lst As New List(Of String)
         FromMain(Function(m) m.btnScanner,
                  OnForm(Of DiaDEWScanner)(Sub(f)
@@ -123,7 +124,7 @@ Public Class ScanTests
         Dim strOpticon As String = OpticonScans("UPC-A,012345678905", "CODE 39,Q5", "EAN-13,100001")
         Dim strMotorola As String = MotorolaScans("0A,012345678905", "01,Q3")
         objSettings.blnClearScanner = False
-        Dim lst As New List(Of String)
+        Dim lst As New List(Of String), frmOrder As Form = Nothing
         FromMain(Function(m) m.btnNewOrder,
                  OnForm(Of DiaDEWOrderEdit)(Sub(f)
                                                 f.ssTabs.SelectedIndex = 1
@@ -134,12 +135,24 @@ Public Class ScanTests
                                                     f.btnScannerClear.PerformClick()
                                                     lst.Add(File.Exists(objSettings.strPathFileLoadText) & " " & File.Exists(objSettings.strPathFileLoadCSV) & " " & (File.ReadAllText(strOpticon).Length > 0) & " " & File.Exists(strMotorola))
                                                 Next
+                                                ' A scanner that can't be cleared still holds the loaded scans, so the next load asks first.
+                                                objSettings.intScanType = 0
+                                                OpticonScans("UPC-A,012345678905")
+                                                f.btnScannerDump.PerformClick()
+                                                Environment.SetEnvironmentVariable("OPTICON_SCANS", Path.Combine(Root, "none.txt"))
+                                                f.btnScannerClear.PerformClick()
+                                                OpticonScans("UPC-A,012345678905")
+                                                Run(Sub() f.btnScannerDump.PerformClick())
                                                 f.btnSave.PerformClick()
+                                                frmOrder = f
                                             End Sub))
+        ' Disposed here with the message box it owned (Mono's finalizer of an undisposed dialog fails).
+        frmOrder.Dispose()
         Assert.Equal({"100001x4 100002x2", "False True True True",
                       "100001x4 100002x7 777777x2", "False False True True",
                       "100001x5 100002x12 777777x2", "False False False True",
                       "100001x5 100002x15 777777x2", "False False False False"}, lst)
+        Assert.Contains(Messages, Function(m) m.Contains("Load Items Again?"))
         Assert.Contains(vbCrLf & "I777777       002+", File.ReadAllText(Directory.GetFiles(objSettings.strLocalExportPath, "X*.ORD").Single))
     End Sub
 

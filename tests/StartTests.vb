@@ -2,6 +2,8 @@ Public Class StartTests
     <Fact>
     Public Sub StartWithNothingStoredShowsInitialSettings()
         Fresh()
+        ' Nothing stored is no failure: each setting takes its default.
+        Assert.Equal("", objSettings.strError)
         Dim frm As New DiaDEWSettings
         Run(Sub()
                 frm.Show()

@@ -10,6 +10,7 @@ Public Class TelxonTests
 
     Private Const ORDER1 As String = "#S12C1234I472Q5&I14720-6Q2&!"
     Private Const ORDER2 As String = "#S12C1234I100Q3&!"
+    Private Const ORDER3 As String = "#S12C5555I12345678901234Q1&!"
     Private mintMaster As Integer = -1
     Private mintSlave As Integer = -1
     Private mstrOldDir As String = Environment.CurrentDirectory
@@ -105,17 +106,20 @@ Public Class TelxonTests
                           End Sub
         main.Show()
         ImportOrder(ORDER1)
-        ImportOrder(ORDER2)
+        ' Two orders in one transmission.
+        ImportOrder(ORDER2 & "^" & ORDER3)
         main.Close()
         Assert.Contains("|" & ORDER1 & "|", strList)
-        Assert.Equal("12,1234;12,1234;", strHeaders)
-        Assert.Equal("472,5 14720-6,2;100,3;", strLines)
+        Assert.Equal("12,1234;12,1234 12,5555;", strHeaders)
+        Assert.Equal("472,5 14720-6,2;100,3 12345678901234,1;", strLines)
         ' One file per order, each with the header and the lines of its own order.
         Dim lstFiles = main.lstOrders.Items.Cast(Of String).OrderBy(Function(n) n).Select(Function(n) File.ReadAllLines(objSettings.strLocalExportPath & "\" & n)).ToList
-        Assert.Equal({"H001234000001", "H001234000002"}, main.lstOrders.Items.Cast(Of String).Select(Function(n) n.Substring(0, 13)).OrderBy(Function(n) n))
-        Assert.All(lstFiles, Sub(l) Assert.StartsWith("H12    00001234", l(1)))
+        Assert.Equal({"H001234000001", "H001234000002", "H005555000003"}, main.lstOrders.Items.Cast(Of String).Select(Function(n) n.Substring(0, 13)).OrderBy(Function(n) n))
+        Assert.Equal({"H12    00001234", "H12    00001234", "H12    00005555"}, lstFiles.Select(Function(l) l(1).Substring(0, 15)))
         Assert.Equal({"I000472       0005 0000000  ", "I14720-6      0002 0000000  "}, lstFiles(0).Skip(2))
         Assert.Equal({"I000100       0003 0000000  "}, lstFiles(1).Skip(2))
+        ' An item longer than 13 characters keeps its first 13.
+        Assert.Equal({"I12345678901230001 0000000  "}, lstFiles(2).Skip(2))
     End Sub
 
     <Fact>
