@@ -74,6 +74,15 @@ Public Class OrderTests
         mnu.PerformClick()
     End Sub
 
+    ''' <summary>Edits an item's line from the grid menu: a new quantity, then Save.</summary>
+    Public Shared Sub EditQty(ByVal f As DiaDEWOrderEdit, ByVal pstrItem As String, ByVal pstrQty As String)
+        Run(Sub() LineMenu(f, pstrItem, f.EditToolStripMenuItem), OnSafe(Of DiaDEWOrderLine)(
+            Sub(l)
+                l.txtQty.Text = pstrQty
+                l.btnSave.PerformClick()
+            End Sub))
+    End Sub
+
     ''' <summary>The first error of a step; the step's window is then closed so the test ends.</summary>
     Public Shared Failure As Exception
     ''' <summary>The windows the steps acted on, disposed after the run (Mono's finalizer of an undisposed dialog fails).</summary>
@@ -278,11 +287,7 @@ Public Class OrderTests
         NewOrder(Sub(f)
                      KeyItem(f, "123", "4")
                      KeyItem(f, "456", "2")
-                     Run(Sub() LineMenu(f, "000123", f.EditToolStripMenuItem), OnSafe(Of DiaDEWOrderLine)(
-                         Sub(l)
-                             l.txtQty.Text = "5"
-                             l.btnSave.PerformClick()
-                         End Sub))
+                     EditQty(f, "000123", "5")
                      LineMenu(f, "000456", f.DeleteToolStripMenuItem)
                      strCounts = f.lblItemCnt.Text & "/" & f.lblPieceCnt.Text
                      f.btnSave.PerformClick()
@@ -374,11 +379,7 @@ Public Class OrderTests
                      Type(f.txtPO, "PO-0123456789012345678901")
                      Type(f.txtMessage, "DAMAGED IN TRANSIT, RETURNED")
                      KeyItem(f, "123", "5")
-                     Run(Sub() LineMenu(f, "000123", f.EditToolStripMenuItem), OnSafe(Of DiaDEWOrderLine)(
-                         Sub(l)
-                             l.txtQty.Text = "2"
-                             l.btnSave.PerformClick()
-                         End Sub))
+                     EditQty(f, "000123", "2")
                      f.btnSave.PerformClick()
                  End Sub).Close()
         Dim strFile = Assert.Single(OrderFiles())
